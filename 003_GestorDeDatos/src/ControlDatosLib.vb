@@ -140,6 +140,8 @@ Public Class ControlDatosLib
 			SerieTabla_Obs = False
 		Else
 			DT_Datos_Series_Obs = New DataTable
+			DT_Datos_CodigosObserv = New DataTable
+			DT_GarantiasObserv = New DataTable
 			Erase etiqDesplegables_Obs
 			SerieTabla_Obs = False
 		End If

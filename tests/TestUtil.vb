@@ -1,0 +1,28 @@
+' Dialog helper shared by the tests. Dismiss closes every modal window it finds, so tests must
+' not run in parallel.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Public Module TestUtil
+
+    ''' <summary>
+    ''' Runs action while a timer closes each modal dialog it opens (MsgBox, ShowDialog), or hands
+    ''' the dialog to onDialog, which must close it. Returns the texts shown, one per line: the
+    ''' message of a MsgBox (Mono keeps it in msgbox_text), else the form's caption.
+    ''' </summary>
+    Public Function Dismiss(action As Action, Optional onDialog As Action(Of Form) = Nothing) As String
+        Dim texts As New List(Of String)
+        Using t As New Timer With {.Interval = 50}
+            AddHandler t.Tick, Sub()
+                                   For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList()
+                                       Dim msg = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+                                       texts.Add(If(msg Is Nothing, f.Text, CStr(msg.GetValue(f))))
+                                       If onDialog Is Nothing Then f.Close() Else onDialog(f)
+                                   Next
+                               End Sub
+            t.Start()
+            action()
+        End Using
+        Return String.Join(vbLf, texts)
+    End Function
+
+End Module

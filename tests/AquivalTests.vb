@@ -153,7 +153,7 @@ Public Class AquivalTests
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
                                t.Stop()
-                               Dim f As Form = Application.OpenForms(Application.OpenForms.Count - 1)
+                               Dim f As Form = Application.OpenForms.Cast(Of Form).Last(Function(x) x.GetType().Name = "DialogForm")
                                f.ActiveControl.Text = ruta
                                CType(f.AcceptButton, Button).PerformClick()
                            End Sub

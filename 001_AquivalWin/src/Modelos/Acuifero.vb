@@ -186,7 +186,7 @@ Public Class Acuifero
     ''' <summary>
     ''' The first cell of m (layers 1-based, rows and columns 0-based) for which falla is True, as
     ''' the message clave with the matrix name, layer, row and column (both 1-based); otherwise
-    ''' Nothing.
+    ''' Nothing, so Is Nothing also tells that no cell meets falla.
     ''' </summary>
     Private Function PrimeraCelda(m As InfoMatrix, clave As String, falla As Func(Of Integer, Integer, Integer, Boolean)) As String
         For c As Integer = 1 To m.Tablas.Count

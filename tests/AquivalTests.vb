@@ -1,5 +1,5 @@
 ' 001 (AquivalWin): the view model's commands under Mono. Paths come through Acuifero.RutaGuardar;
-' the one file dialog (open) is answered by a timer.
+' the one file dialog (open) is answered through TestUtil.Dismiss.
 Public Class AquivalTests
     Implements IDisposable
 
@@ -150,15 +150,11 @@ Public Class AquivalTests
         Assert.Equal(Msg("msg_Guardado", ruta), vm.MensajeValidacion)
 
         ' Answers the open dialog with the saved file.
-        Dim t As New Timer With {.Interval = 200}
-        AddHandler t.Tick, Sub()
-                               t.Stop()
-                               Dim f As Form = Application.OpenForms.Cast(Of Form).Last(Function(x) x.GetType().Name = "DialogForm")
-                               f.ActiveControl.Text = ruta
-                               CType(f.AcceptButton, Button).PerformClick()
-                           End Sub
-        t.Start()
-        vm.OpenProjectCommand.Execute(Nothing)
+        TestUtil.Dismiss(Sub() vm.OpenProjectCommand.Execute(Nothing),
+                         Sub(f)
+                             f.ActiveControl.Text = ruta
+                             CType(f.AcceptButton, Button).PerformClick()
+                         End Sub)
 
         Assert.Equal(Msg("msg_Abierto", ruta), vm.MensajeValidacion)
         Assert.NotSame(antes, vm.Acuifero)

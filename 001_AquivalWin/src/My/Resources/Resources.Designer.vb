@@ -11,7 +11,7 @@ Namespace My.Resources
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
      Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(), _
      Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
-    Friend Module Resources
+    Public Module Resources
 
         Private resourceMan As Global.System.Resources.ResourceManager
 
@@ -153,7 +153,7 @@ Namespace My.Resources
             End Get
         End Property
 
-        Friend ReadOnly Property Label_Aquival() As String
+        Public ReadOnly Property Label_Aquival() As String
             Get
                 Return ResourceManager.GetString("Label_Aquival", resourceCulture)
             End Get
@@ -354,6 +354,198 @@ Namespace My.Resources
         Friend ReadOnly Property SFD_Titulo() As String
             Get
                 Return ResourceManager.GetString("SFD_Titulo", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Tab_Geometria() As String
+            Get
+                Return ResourceManager.GetString("Tab_Geometria", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Tab_Caracterizacion() As String
+            Get
+                Return ResourceManager.GetString("Tab_Caracterizacion", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Tab_PropHidraulicas() As String
+            Get
+                Return ResourceManager.GetString("Tab_PropHidraulicas", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Tab_Contorno() As String
+            Get
+                Return ResourceManager.GetString("Tab_Contorno", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Tab_AccionesElementales() As String
+            Get
+                Return ResourceManager.GetString("Tab_AccionesElementales", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Tab_ParamControl() As String
+            Get
+                Return ResourceManager.GetString("Tab_ParamControl", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Tab_Simulacion() As String
+            Get
+                Return ResourceManager.GetString("Tab_Simulacion", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Btn_Nuevo() As String
+            Get
+                Return ResourceManager.GetString("Btn_Nuevo", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Btn_Abrir() As String
+            Get
+                Return ResourceManager.GetString("Btn_Abrir", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Btn_Guardar() As String
+            Get
+                Return ResourceManager.GetString("Btn_Guardar", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Btn_GuardarComo() As String
+            Get
+                Return ResourceManager.GetString("Btn_GuardarComo", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Btn_Calculo1() As String
+            Get
+                Return ResourceManager.GetString("Btn_Calculo1", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Btn_Calculo2() As String
+            Get
+                Return ResourceManager.GetString("Btn_Calculo2", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Btn_Calculo3() As String
+            Get
+                Return ResourceManager.GetString("Btn_Calculo3", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Btn_Calculo0() As String
+            Get
+                Return ResourceManager.GetString("Btn_Calculo0", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Btn_ValidarTodo() As String
+            Get
+                Return ResourceManager.GetString("Btn_ValidarTodo", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Btn_Resultados() As String
+            Get
+                Return ResourceManager.GetString("Btn_Resultados", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Btn_Colorear() As String
+            Get
+                Return ResourceManager.GetString("Btn_Colorear", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Btn_Definir() As String
+            Get
+                Return ResourceManager.GetString("Btn_Definir", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Btn_Actualizar() As String
+            Get
+                Return ResourceManager.GetString("Btn_Actualizar", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Btn_Validar() As String
+            Get
+                Return ResourceManager.GetString("Btn_Validar", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Btn_Ayuda() As String
+            Get
+                Return ResourceManager.GetString("Btn_Ayuda", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Btn_Anyadir() As String
+            Get
+                Return ResourceManager.GetString("Btn_Anyadir", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Btn_Borrar() As String
+            Get
+                Return ResourceManager.GetString("Btn_Borrar", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Label_Filas() As String
+            Get
+                Return ResourceManager.GetString("Label_Filas", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Label_Columnas() As String
+            Get
+                Return ResourceManager.GetString("Label_Columnas", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Label_Capas() As String
+            Get
+                Return ResourceManager.GetString("Label_Capas", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Label_Capa() As String
+            Get
+                Return ResourceManager.GetString("Label_Capa", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Label_Nombre() As String
+            Get
+                Return ResourceManager.GetString("Label_Nombre", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Label_Tipo() As String
+            Get
+                Return ResourceManager.GetString("Label_Tipo", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Label_SerieRecarga() As String
+            Get
+                Return ResourceManager.GetString("Label_SerieRecarga", resourceCulture)
+            End Get
+        End Property
+
+        Public ReadOnly Property Label_Transitorio() As String
+            Get
+                Return ResourceManager.GetString("Label_Transitorio", resourceCulture)
             End Get
         End Property
     End Module

@@ -166,7 +166,7 @@ Public Class Form1
 
                     Lector.DameValor("ArchivoProy", 0)
 
-                    Charter_Add1(tipo, nombre, codElem, modelo) = True
+                    Charter_Add1.FromAquatool(tipo, nombre, codElem, modelo) = True
                     LectorDatos.fromDALVOLOR = True
                     'Asignar aquí la ruta de los archivos y cargarselos dependiendo del modelo seleccionado
                     Select Case modelo
@@ -187,7 +187,7 @@ Public Class Form1
                             Arch2 = Directorio & "simges.info"
                             Charter_Grafico1.SinPuntos = True
                             TP_Observados.Text = My.Resources.tabObservadosSimges
-                            Charter_Observados1(tipo, nombre, codElem, "SIMGES") = True
+                            Charter_Observados1.FromAquatool(tipo, nombre, codElem, "SIMGES") = True
                         Case "OPTIGES"
                             Arch1 = Directorio & "optiges.info"
                         Case "SIMRISK"
@@ -237,7 +237,7 @@ Public Class Form1
             Else
                 ' Index 0 is the results file and index 1 the observed file. LecturaCorrecta
                 ' reflects the last of these reads.
-                LectorDatos.set_RutaArchivResult(0, Arch1)
+                LectorDatos.RutaArchivResult(0) = Arch1
                 ArchIncorr = LectorDatos.LecturaCorrecta
 
                 ' A results file that cannot be read closes the form.
@@ -248,7 +248,7 @@ Public Class Form1
                 Charter_Grafico1.Arch1 = Arch1
                 PonerTituloVentana()
                 If (Arch2 <> "") And (Arch2 <> "False") Then
-                    LectorDatos.set_RutaArchivResult(1, Arch2)
+                    LectorDatos.RutaArchivResult(1) = Arch2
                     ArchIncorr = LectorDatos.LecturaCorrecta
                     'Si el archivo no se lee bien, chulo, seguimos solo leyendo el de resultados
                     If (ArchIncorr = False) Then
@@ -411,7 +411,7 @@ Public Class Form1
         If Nocargar = False Then
             Charter_Grafico1.LimpiarGrafico()
             DesactivarModulos()
-            LectorDatos.set_RutaArchivResult(0, Arch1)
+            LectorDatos.RutaArchivResult(0) = Arch1
             ArchIncorr = LectorDatos.LecturaCorrecta
             If ArchIncorr = True Then
                 PonerTituloVentana()

@@ -117,7 +117,7 @@ Public Class Charter_Grafico
     Public ModuleEdicion As Charter_Edicion
     Private ModuleDisenyo As Charter_Opciones
     Private ModuleAnalisis As Charter_Analisis
-    Private ModuleResumenes As Charter_Resumenes
+    Private ModuleResumenes As New Charter_Resumenes
 
     ''' <summary>
     ''' Asigna objeto de tipo Charter_Add

@@ -1,21 +1,9 @@
+' 002 (eGraf): Form1 as My.MyApplication starts it, with its panels joined in Form1_Load.
 Public Class VisorTests
 
-    Private Shared Function Dato(nombre As String, <System.Runtime.CompilerServices.CallerFilePath> Optional fuente As String = "") As String
-        Return Path.Combine(Path.GetDirectoryName(fuente), "data", "visor", nombre)
+    Private Shared Function Dato(nombre As String) As String
+        Return Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../data/visor", nombre))
     End Function
-
-    ''' <summary>Answers the next modal file dialog: types the path as its file name and accepts.</summary>
-    Private Shared Sub ResponderArchivo(ruta As String)
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               Dim d = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Modal)
-                               If d Is Nothing Then Return
-                               t.Dispose()
-                               d.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = ruta
-                               CType(d.AcceptButton, Button).PerformClick()
-                           End Sub
-        t.Start()
-    End Sub
 
     <Fact>
     Public Sub SinArchivoArrancaConPanelesDeshabilitados()
@@ -30,14 +18,19 @@ Public Class VisorTests
     Public Sub NuevoCargaElArchivoYAnyadirDibujaLaSerieElegida()
         Using f As New Visor_Graficos_DALVOLOR.Form1
             f.Show()
-            ResponderArchivo(Dato("mensual.info"))
-            f.NuevoToolStripMenuItem.PerformClick()
+            ' Answers Archivo > Nuevo's open dialog with the results file.
+            TestUtil.Dismiss(Sub() f.NuevoToolStripMenuItem.PerformClick(),
+                             Sub(d)
+                                 d.ActiveControl.Text = Dato("mensual.info")
+                                 CType(d.AcceptButton, Button).PerformClick()
+                             End Sub)
             Assert.True(f.Charter_Add1.Enabled)
             f.Charter_Add1.CB_S8.SelectedIndex = 1
             f.Charter_Add1.BT_Anyadir.PerformClick()
             Dim serie = f.Charter_Grafico1.Chart1.Series.Single()
             Assert.Equal("Embalse B", serie.Name)
             Assert.Equal({20.0, 21.0, 22.0}, serie.Points.Select(Function(p) p.YValues(0)))
+            ' No series left, so closing asks nothing.
             f.Charter_Grafico1.LimpiarGrafico()
         End Using
     End Sub

@@ -1619,7 +1619,7 @@ Public Class Charter_Grafico
 
         Dim b As Integer = Chart1.ChartAreas(0).AxisY.ScaleView.Size * 1.55
         Chart1.ChartAreas(0).AxisY.ScaleView.Size = b
-        If Chart1.ChartAreas(0).AxisY.ScaleView.Size > 0 Then
+        If Chart1.ChartAreas(0).AxisY2.ScaleView.Size > 0 Then
             b = Chart1.ChartAreas(0).AxisY2.ScaleView.Size * 1.55
             Chart1.ChartAreas(0).AxisY2.ScaleView.Size = b
         End If
@@ -1642,7 +1642,7 @@ Public Class Charter_Grafico
 
         End If
 
-        If Chart1.ChartAreas(0).AxisY.ScaleView.Size > 0 And Chart1.ChartAreas(0).AxisY2.ScaleView.Size >= Chart1.ChartAreas(0).AxisY2.Maximum Then
+        If Chart1.ChartAreas(0).AxisY2.ScaleView.Size > 0 And Chart1.ChartAreas(0).AxisY2.ScaleView.Size >= Chart1.ChartAreas(0).AxisY2.Maximum Then
 
             Chart1.ChartAreas(0).AxisY2.ScaleView.Size = Chart1.ChartAreas(0).AxisY2.Maximum
 

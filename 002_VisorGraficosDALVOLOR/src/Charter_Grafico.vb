@@ -1393,8 +1393,8 @@ Public Class Charter_Grafico
                 ModuleAnalisis.Charter_Analisis_Load()
 
             Else
-                Me.CambiarMensaje = My.Resources.ProblemRefreshGraf
                 DeshabilitarModulos()
+                Me.CambiarMensaje = My.Resources.ProblemRefreshGraf
 
             End If
 

@@ -72,8 +72,8 @@ Partial Public Class Charter_Observados
 
         For Each ctr As Control In GB_Observados.Controls
             If TypeOf ctr Is ComboBox Then
+                CType(ctr, ComboBox).DataSource = Nothing
                 CType(ctr, ComboBox).SelectedIndex = -1
-                CType(ctr, ComboBox).Items.Clear()
             End If
         Next
 
@@ -697,7 +697,7 @@ Partial Public Class Charter_Observados
             ' same code combination occurs in several rows. The warning is shown, but the series
             ' is still added.
             If Datos.Rows.Count > 1 Then
-                GrafPrincipal.CambiarMensaje = My.Resources.msgSeriesConMismoNombre
+                GrafPrincipal.CambiarMensaje = String.Format(My.Resources.msgSeriesConMismoNombre, Datos.Rows.Count)
             End If
         End If
 

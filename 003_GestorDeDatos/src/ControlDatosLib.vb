@@ -662,6 +662,7 @@ salir:
 				Dim i2 As Integer = mesini
 				' Lists every month from start to end inclusive as m/yyyy. Example: 11/2000 to
 				' 2/2001 gives 11/2000, 12/2000, 1/2001, 2/2001.
+				ReDim vectMeses(0)
 				vectMeses(0) = i2 & "/" & i1
 				i2 = i2 + 1
 				If i2 > 12 Then

@@ -202,6 +202,7 @@ Public Class Charter_Add
             Me.CB_SR_Meses.Enabled = False
 
             Dim vetorMeses = LectorDatos.DameVetorMeses
+            Me.CB_SR_Meses.Items.Clear()
             For index As Integer = 0 To vetorMeses.Length - 1
 
                 Me.CB_SR_Meses.Items.Add(vetorMeses(index))

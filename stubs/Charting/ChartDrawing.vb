@@ -168,7 +168,7 @@ Partial Public Class Chart
         If x <= 0 OrElse Double.IsNaN(x) OrElse Double.IsInfinity(x) Then Return 1
         Dim e = Math.Pow(10, Math.Floor(Math.Log10(x)))
         Dim f = x / e
-        Return If(f <= 1, 1, If(f <= 2, 2, If(f <= 5, 5, 10))) * e
+        Return If(f <= 1.000001, 1, If(f <= 2.000001, 2, If(f <= 5.000001, 5, 10))) * e
     End Function
 
     ''' <summary>An axis' automatic range from the data of its area: {min, max}, NaN when it has none.</summary>
@@ -220,8 +220,8 @@ Partial Public Class Chart
             End If
             If axis.IsMarginVisible Then
                 Dim stepV = Nice((hi - lo) / 5)
-                lo = Math.Floor(lo / stepV) * stepV
-                hi = Math.Ceiling(hi / stepV) * stepV
+                lo = Math.Floor(lo / stepV + 0.000001) * stepV
+                hi = Math.Ceiling(hi / stepV - 0.000001) * stepV
             End If
         End If
         If hi = lo Then
@@ -332,7 +332,7 @@ Partial Public Class Chart
                 While ((m.Year * 12 + m.Month - 1) Mod stepM) <> 0
                     m = m.AddMonths(1)
                 End While
-                While m.ToOADate() <= g.Hi + 0.000001 AndAlso g.Ticks.Count < 1000
+                While m.ToOADate() <= g.Hi + 0.000001 AndAlso g.Ticks.Count < 1000 AndAlso m.Year < 9800
                     g.Ticks.Add(m.ToOADate())
                     m = m.AddMonths(stepM)
                 End While

@@ -4,13 +4,13 @@ Public Class AquivalTests
     Implements IDisposable
 
     Private ReadOnly _rm As New Resources.ResourceManager("AquivalWin.Resources", GetType(AquivalWin.ViewModels.MainWindowViewModel).Assembly)
-    Private ReadOnly _dir As String = Path.Combine(Path.GetTempPath(), "aquival_" & Guid.NewGuid().ToString("N"))
+    Friend ReadOnly _dir As String = Path.Combine(Path.GetTempPath(), "aquival_" & Guid.NewGuid().ToString("N"))
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If Directory.Exists(_dir) Then Directory.Delete(_dir, True)
     End Sub
 
-    Private Function Msg(clave As String, ParamArray args() As Object) As String
+    Friend Function Msg(clave As String, ParamArray args() As Object) As String
         Return String.Format(_rm.GetString(clave), args)
     End Function
 
@@ -23,7 +23,7 @@ Public Class AquivalTests
     End Sub
 
     ' A 2 x 3 x 2 model, right in every section, with its save path in its own folder.
-    Private Function Modelo() As AquivalWin.ViewModels.MainWindowViewModel
+    Friend Function Modelo() As AquivalWin.ViewModels.MainWindowViewModel
         Dim vm As New AquivalWin.ViewModels.MainWindowViewModel()
         Dim a = vm.Acuifero
         a.Filas = 2 : a.Columnas = 3 : a.Capas = 2

@@ -144,6 +144,7 @@ Public Class Form1
                     codElem = Lector.DameValor("CodElem", 0)
                     escenario = Lector.DameValor("Escenario", 0)
                     Idioma = Lector.DameValor("Idioma", 0)
+                    If Idioma = "" Or Idioma = "False" Then Idioma = My.Settings.Idioma
                     If Idioma.Contains("en") Then
                         Idioma = "en-GB"
                     End If

@@ -374,7 +374,7 @@ Public Class Charter_Add
             Case "SIMRISK"
                 modNum = 3
             Case "EVALHID"
-                modNum = 9
+                modNum = 2
         End Select
 
         ' Type 10 shows a no-results message and stops before anything is selected.

@@ -81,6 +81,8 @@ Public Class VisorArranqueTests
                   End Sub)
     End Sub
 
+    ''' <summary>No lookup row names EVALHID's element types, so a name alone chooses nothing; the
+    ''' start still runs to its end.</summary>
     <Fact>
     Public Sub EvalhidSinCodigoTerminaDeArrancarSinSerie()
         Using f = Arranca(Comandos("EVALHID", 25, "<NombreElemento>Cuenca Baja</NombreElemento>"))

@@ -25,4 +25,18 @@ Public Module TestUtil
         Return String.Join(vbLf, texts)
     End Function
 
+    ''' <summary>A file of the viewer's test data.</summary>
+    Public Function Dato(nombre As String) As String
+        Return Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../data/visor", nombre))
+    End Function
+
+    ''' <summary>Form1 takes its command line from Command() in a field initializer; this sets that
+    ''' field before Show runs Form1_Load, as a start with that argument does.</summary>
+    Public Function Arranca(cmd As String) As Visor_Graficos_DALVOLOR.Form1
+        Dim f As New Visor_Graficos_DALVOLOR.Form1
+        f.GetType().GetField("commands", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(f, cmd)
+        f.Show()
+        Return f
+    End Function
+
 End Module

@@ -4,15 +4,6 @@ Public Class VisorArranqueTests
     Private Shared ReadOnly Datos As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../data/visor/dalvolor")) & Path.DirectorySeparatorChar
     Private Shared ReadOnly Ajustes As Visor_Graficos_DALVOLOR.My.MySettings = Visor_Graficos_DALVOLOR.My.MySettings.Default
 
-    ''' <summary>Form1 takes its command line from Command() in a field initializer; this sets that
-    ''' field before Show runs Form1_Load, as a start with that argument does.</summary>
-    Private Shared Function Arranca(cmd As String) As Visor_Graficos_DALVOLOR.Form1
-        Dim f As New Visor_Graficos_DALVOLOR.Form1
-        f.GetType().GetField("commands", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(f, cmd)
-        f.Show()
-        Return f
-    End Function
-
     Private Shared Function Comandos(modelo As String, tipo As Integer, elemento As String, Optional dir As String = Nothing) As String
         Return $"<eGraf><Comandos>True</Comandos><Modelo>{modelo}</Modelo><Directorio>{If(dir, Datos)}</Directorio><Tipo>{tipo}</Tipo>{elemento}<Escenario>0</Escenario></eGraf>"
     End Function

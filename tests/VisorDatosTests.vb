@@ -3,10 +3,6 @@
 
 Public Class VisorDatosTests
 
-    Private Shared Function Dato(nombre As String) As String
-        Return Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../data/visor", nombre))
-    End Function
-
     ''' <summary>Runs action answering its file dialog with ruta; closes the message boxes and returns their texts.</summary>
     Private Shared Function Abrir(action As Action, ruta As String) As String
         Return TestUtil.Dismiss(action, Sub(d)
@@ -145,14 +141,6 @@ Public Class VisorDatosTests
         End Using
     End Sub
 
-    ''' <summary>A Form1 started with this command line (Form1 reads it from Command()).</summary>
-    Private Shared Function Lanzar(comandos As String) As Visor_Graficos_DALVOLOR.Form1
-        Dim f As New Visor_Graficos_DALVOLOR.Form1
-        GetType(Visor_Graficos_DALVOLOR.Form1).GetField("commands", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(f, comandos)
-        f.Show()
-        Return f
-    End Function
-
     Private Shared Function Tabla() As Visor_Graficos_DALVOLOR.TablaResumen
         Return Application.OpenForms.Cast(Of Form).SelectMany(Function(x) x.Controls.OfType(Of Visor_Graficos_DALVOLOR.TablaResumen)).Last()
     End Function
@@ -163,7 +151,7 @@ Public Class VisorDatosTests
 
     <Fact>
     Public Sub AnalisisAgrupaCadaSerieYAbreLaTablaResumen()
-        Using f = Lanzar("<Comandos><Modelo>SIMGES</Modelo><Directorio>" & Dato("simges") & Path.DirectorySeparatorChar & "</Directorio><Tipo>30</Tipo><NombreElemento>D1</NombreElemento><CodElem>5</CodElem><Escenario>0</Escenario><Idioma>es</Idioma></Comandos>")
+        Using f = Arranca("<Comandos><Modelo>SIMGES</Modelo><Directorio>" & Dato("simges") & Path.DirectorySeparatorChar & "</Directorio><Tipo>30</Tipo><NombreElemento>D1</NombreElemento><CodElem>5</CodElem><Escenario>0</Escenario><Idioma>es</Idioma></Comandos>")
             ' The launch added the demand's deficit (0..23 from October 2000) and collapsed the side panel; Suministro (100..123) is added by hand.
             Dim c = f.Charter_Grafico1.Chart1
             f.BT_MostrOcult.PerformClick()

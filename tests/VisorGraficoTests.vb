@@ -17,10 +17,6 @@ Public Class VisorGraficoTests
         Directory.Delete(_dir, True)
     End Sub
 
-    Private Shared Function Dato(nombre As String) As String
-        Return Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../data/visor", nombre))
-    End Function
-
     ''' <summary>
     ''' Answers a message box with respuesta, a file dialog with ruta, any other dialog (ruta empty)
     ''' with its accept button. Each dialog is answered once, after the timer's tick, so that a
@@ -115,9 +111,7 @@ Public Class VisorGraficoTests
         End Using
         Assert.Contains("<NOMBRE>Embalse A</NOMBRE>", File.ReadAllText(alSalir))
 
-        Using f As New Visor_Graficos_DALVOLOR.Form1
-            GetType(Visor_Graficos_DALVOLOR.Form1).GetField("commands", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(f, """" & gat & """")
-            f.Show()
+        Using f = Arranca("""" & gat & """")
             Assert.Equal({20.0, 21.0, 22.0}, Serie(f, "Embalse B").Points.Select(Function(p) p.YValues(0)))
             Serie(f, "Embalse B").Color = Drawing.Color.Red
             ' Refresh reads the results again and keeps the chart as it was drawn.

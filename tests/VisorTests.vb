@@ -1,10 +1,6 @@
 ' 002 (eGraf): Form1 as My.MyApplication starts it, with its panels joined in Form1_Load.
 Public Class VisorTests
 
-    Private Shared Function Dato(nombre As String) As String
-        Return Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../data/visor", nombre))
-    End Function
-
     <Fact>
     Public Sub SinArchivoArrancaConPanelesDeshabilitados()
         Using f As New Visor_Graficos_DALVOLOR.Form1

@@ -88,6 +88,9 @@ Public Class VisorArranqueTests
         Dim aviso = TestUtil.Dismiss(Sub() f = Arranca(Comandos("SIMGES", 12, "", Datos & "no/")))
         Assert.Equal(String.Format(Visor_Graficos_DALVOLOR.My.Resources.ArchivoNoExiste, Datos & "no/simges.info"), aviso)
         Assert.True(f.IsDisposed)
+        ' Mono leaves a form closed during Load in OpenForms; the chart's double-click copy looks
+        ' at OpenForms(0), so later tests need it gone.
+        GetType(FormCollection).GetMethod("Remove", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Application.OpenForms, {f})
     End Sub
 
     <Fact>

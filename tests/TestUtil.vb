@@ -25,6 +25,25 @@ Public Module TestUtil
         Return String.Join(vbLf, texts)
     End Function
 
+    ''' <summary>
+    ''' Answers a message box with respuesta, a file dialog with ruta, any other dialog (ruta empty)
+    ''' with its accept button. Each dialog is answered once, after the timer's tick, so that a
+    ''' message box it raises (Mono's "folder does not exist", an overwrite prompt) is answered too.
+    ''' </summary>
+    Public Function Responde(ruta As String, Optional respuesta As DialogResult = DialogResult.Yes) As Action(Of Form)
+        Return Sub(d)
+                   If d.GetType().Name = "MessageBoxForm" Then
+                       d.DialogResult = respuesta
+                   ElseIf d.Tag Is Nothing Then
+                       d.Tag = ruta
+                       d.BeginInvoke(Sub()
+                                         If ruta <> "" Then d.ActiveControl.Text = ruta
+                                         CType(d.AcceptButton, Button).PerformClick()
+                                     End Sub)
+                   End If
+               End Sub
+    End Function
+
     ''' <summary>A file of the viewer's test data.</summary>
     Public Function Dato(nombre As String) As String
         Return Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../data/visor", nombre))

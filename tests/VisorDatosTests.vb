@@ -3,13 +3,9 @@
 
 Public Class VisorDatosTests
 
-    ''' <summary>Runs action answering its file dialog with ruta; closes the message boxes and returns their texts.</summary>
+    ''' <summary>Runs action answering its file dialog with ruta and its message boxes; returns their texts.</summary>
     Private Shared Function Abrir(action As Action, ruta As String) As String
-        Return TestUtil.Dismiss(action, Sub(d)
-                                            If d.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) IsNot Nothing Then d.Close() : Return
-                                            d.ActiveControl.Text = ruta
-                                            CType(d.AcceptButton, Button).PerformClick()
-                                        End Sub)
+        Return TestUtil.Dismiss(action, Responde(ruta))
     End Function
 
     Private Shared Function Res(clave As String) As String

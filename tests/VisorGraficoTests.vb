@@ -17,25 +17,6 @@ Public Class VisorGraficoTests
         Directory.Delete(_dir, True)
     End Sub
 
-    ''' <summary>
-    ''' Answers a message box with respuesta, a file dialog with ruta, any other dialog (ruta empty)
-    ''' with its accept button. Each dialog is answered once, after the timer's tick, so that a
-    ''' message box it raises (Mono's "folder does not exist", an overwrite prompt) is answered too.
-    ''' </summary>
-    Private Shared Function Responde(ruta As String, Optional respuesta As DialogResult = DialogResult.Yes) As Action(Of Form)
-        Return Sub(d)
-                   If d.GetType().Name = "MessageBoxForm" Then
-                       d.DialogResult = respuesta
-                   ElseIf d.Tag Is Nothing Then
-                       d.Tag = ruta
-                       d.BeginInvoke(Sub()
-                                         If ruta <> "" Then d.ActiveControl.Text = ruta
-                                         CType(d.AcceptButton, Button).PerformClick()
-                                     End Sub)
-                   End If
-               End Sub
-    End Function
-
     ''' <summary>Form1 shown with mensual.info loaded through Archivo › Nuevo and its two series added.</summary>
     Private Shared Function Abierto() As Visor_Graficos_DALVOLOR.Form1
         Dim f As New Visor_Graficos_DALVOLOR.Form1

@@ -15,11 +15,7 @@ Public Class VisorTests
         Using f As New Visor_Graficos_DALVOLOR.Form1
             f.Show()
             ' Answers Archivo > Nuevo's open dialog with the results file.
-            TestUtil.Dismiss(Sub() f.NuevoToolStripMenuItem.PerformClick(),
-                             Sub(d)
-                                 d.ActiveControl.Text = Dato("mensual.info")
-                                 CType(d.AcceptButton, Button).PerformClick()
-                             End Sub)
+            TestUtil.Dismiss(Sub() f.NuevoToolStripMenuItem.PerformClick(), Responde(Dato("mensual.info")))
             Assert.True(f.Charter_Add1.Enabled)
             f.Charter_Add1.CB_S8.SelectedIndex = 1
             f.Charter_Add1.BT_Anyadir.PerformClick()

@@ -2,17 +2,16 @@ Imports GestorDeDatos
 
 Public Class GestorDeDatosTests
 
-    ' Paths as a Windows user gives them: the reader finds a SERIESTABLA file beside the results
-    ' file through its last "\" (MONO_IOMAP=all maps them).
+    ' Full paths as this system gives them; the tests run in the output folder, not the data's.
     Private Shared Function Ruta(nombre As String) As String
-        Return IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../data/003", nombre)).Replace("/"c, "\"c)
+        Return IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../data/003", nombre))
     End Function
 
     ' A copy of an example file with one text replaced (in the output folder, overwritten each time).
     Private Shared Function Variante(nombre As String, de As String, a As String) As String
         Dim f = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "variante.info")
         IO.File.WriteAllText(f, IO.File.ReadAllText(Ruta(nombre)).Replace(de, a))
-        Return f.Replace("/"c, "\"c)
+        Return f
     End Function
 
     ' Reads a file (cod 0 simulated, 1 observed) in the given UI language; returns the dialog texts.

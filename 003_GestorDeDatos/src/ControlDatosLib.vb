@@ -507,7 +507,7 @@ Public Class ControlDatosLib
 				If IO.File.Exists(vectorsplit(pos)) Then
 					rutaArchivoValores = (vectorsplit(pos))
 				Else
-					rutaArchivoValores = Left(RutaArchiv, InStrRev(RutaArchiv, "\")) & vectorsplit(pos)
+					rutaArchivoValores = Left(RutaArchiv, InStrRev(RutaArchiv, IO.Path.DirectorySeparatorChar)) & vectorsplit(pos)
 					If Not IO.File.Exists(rutaArchivoValores) Then
 						MsgBox(My.Resources.NoArchivoSeries, MsgBoxStyle.Critical, My.Resources.msgAtencion)
 						LectCorrecta = False

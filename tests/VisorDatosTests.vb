@@ -193,6 +193,25 @@ Public Class VisorDatosTests
         End Using
     End Sub
 
+    ' A last year of one month is summed as a group of its own.
+    <Fact>
+    Public Sub AcumuladoAnualGuardaUnUltimoAnyoDeUnMes()
+        Using f As New Visor_Graficos_DALVOLOR.Form1
+            f.Show()
+            Abrir(Sub() f.NuevoToolStripMenuItem.PerformClick(), Dato("enero.info"))
+            f.Charter_Add1.CB_S8.SelectedIndex = 0
+            f.Charter_Add1.BT_Anyadir.PerformClick()
+            Dim a = f.Charter_Analisis1
+            f.TB_Menus.SelectedTab = f.TP_Analisis
+            a.CB_Fexas.SelectedIndex = 1
+            a.CB_Agrupac.SelectedIndex = 0
+            a.BT_Mostrar.PerformClick()
+            Dim s = f.Charter_Grafico1.Chart1.Series(0)
+            Assert.Equal({3.0, 4}, Valores(s))
+            Assert.Equal(New Date(2001, 1, 1).ToOADate(), s.Points(1).XValue)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub SimriskGruposDeColoresYCurvaMensualDeNoExcedencia()
         Using f As New Visor_Graficos_DALVOLOR.Form1

@@ -673,7 +673,7 @@ Public Class Charter_Grafico
                     ' summed into one value. For keys A,A,B,B,B and values 1,2,3,4,5 the result is
                     ' [3, 12]. Only adjacent points are joined, so a key that appears again later
                     ' starts a new group.
-                    Do While (contay < Series.Length - 1)
+                    Do While (contay < Series.Length - 1) Or nuevo
                         nuevo = False
                         'Añade un nuevo step en los vectores
                         ReDim Preserve ValorY(contax)
@@ -1642,7 +1642,7 @@ Public Class Charter_Grafico
 
         End If
 
-        If Chart1.ChartAreas(0).AxisY2.ScaleView.Size > 0 And Chart1.ChartAreas(0).AxisY2.ScaleView.Size >= Chart1.ChartAreas(0).AxisY2.Maximum Then
+        If Chart1.ChartAreas(0).AxisY.ScaleView.Size > 0 And Chart1.ChartAreas(0).AxisY2.ScaleView.Size >= Chart1.ChartAreas(0).AxisY2.Maximum Then
 
             Chart1.ChartAreas(0).AxisY2.ScaleView.Size = Chart1.ChartAreas(0).AxisY2.Maximum
 

@@ -161,6 +161,14 @@ Public Class AquivalTests
         Assert.Equal(ruta, vm.Acuifero.RutaGuardar)
         Assert.True(vm.Acuifero.CaracterizacionIsEnabled)
         Assert.Equal(Contenido(antes), Contenido(vm.Acuifero))
+
+        ' Well-formed XML that is no model (a chart project) is reported as a file that cannot be opened.
+        Dim otro As String = Path.Combine(_dir, "g.gat")
+        File.WriteAllText(otro, "<Grafico><Titulo>g</Titulo></Grafico>")
+        Dim mensajes As New List(Of String)
+        AddHandler vm.PropertyChanged, Sub(s, e) mensajes.Add(vm.MensajeValidacion)
+        TestUtil.Dismiss(Sub() vm.OpenProjectCommand.Execute(Nothing), Responde(otro))
+        Assert.Contains(Msg("msg_ErrorAbrir", otro), mensajes)
     End Sub
 
     <Fact>

@@ -348,7 +348,7 @@ Public Class Acuifero
 
     Public Sub AbrirModelo(ruta As String)
         Dim lector As New Utilidades.LectorXml
-        If Not lector.Lee(ruta) Then
+        If Not lector.Lee(ruta) OrElse Not IsNumeric(lector.DameValor("FILAS")) Then
             Informar(String.Format(My.Resources.Resources.msg_ErrorAbrir, ruta))
             Return
         End If

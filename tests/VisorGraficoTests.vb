@@ -181,12 +181,24 @@ Public Class VisorGraficoTests
             Next
             ' Printing goes through the print dialog to the machine's printer; where none is
             ' installed, PrintDocument.Print throws InvalidPrinterException. A preview controller
-            ' keeps a real printer from printing a page.
-            g.Chart1.Printing.PrintDocument.PrintController = New Drawing.Printing.PreviewPrintController()
+            ' keeps a real printer from printing a page; where there is one, its page (in 1/100 inch)
+            ' has ink only inside the margins.
+            Dim vista As New Drawing.Printing.PreviewPrintController()
+            g.Chart1.Printing.PrintDocument.PrintController = vista
             Dim fallo As Exception = Nothing
             Dim dialogo = TestUtil.Dismiss(Sub() fallo = Record.Exception(Sub() g.ImprimirToolStripMenuItem.PerformClick()), Responde(""))
             Assert.Equal("Print", dialogo)
             Assert.Equal(Drawing.Printing.PrinterSettings.InstalledPrinters.Count = 0, TypeOf fallo Is Drawing.Printing.InvalidPrinterException)
+            If fallo Is Nothing Then
+                Dim pagina = CType(vista.GetPreviewPageInfo().Single().Image, Drawing.Bitmap)
+                Dim m = g.Chart1.Printing.PrintDocument.DefaultPageSettings.Margins
+                Dim margenes As New Drawing.Rectangle(m.Left, m.Top, pagina.Width - m.Left - m.Right, pagina.Height - m.Top - m.Bottom)
+                Dim tinta = (From x In Enumerable.Range(0, pagina.Width \ 5) From y In Enumerable.Range(0, pagina.Height \ 5)
+                             Let c = pagina.GetPixel(x * 5, y * 5) Where c.A > 0 AndAlso c.ToArgb() <> Drawing.Color.White.ToArgb()
+                             Select New Drawing.Point(x * 5, y * 5)).ToList()
+                Assert.NotEmpty(tinta)
+                Assert.All(tinta, Sub(p) Assert.True(margenes.Contains(p), p.ToString()))
+            End If
             ' Mono leaves its "Printing" status window open after the failure.
             Application.OpenForms.Cast(Of Form).Where(Function(x) x.Text = "Printing").ToList().ForEach(Sub(x) x.Close())
             g.LimpiarGráficoToolStripMenuItem.PerformClick()

@@ -104,13 +104,7 @@ Public Class Chart
 
     ''' <summary>Writes the chart as drawn now, at the control's size, in the given format (EMF holds the picture as a bitmap).</summary>
     Public Sub SaveImage(ByVal imageFileName As String, ByVal format As ImageFormat)
-        Dim w = If(Width > 10, Width, 800)
-        Dim h = If(Height > 10, Height, 500)
-        Using bmp As New Bitmap(w, h)
-            Using g = Graphics.FromImage(bmp)
-                g.Clear(If(BackColor.A = 0, Color.White, BackColor))
-                Render(g, New Rectangle(0, 0, w, h))
-            End Using
+        Using bmp = RenderImage()
             If format.Equals(ImageFormat.Emf) Then
                 WriteEmf(imageFileName, bmp)
             Else
@@ -118,6 +112,16 @@ Public Class Chart
             End If
         End Using
     End Sub
+
+    ''' <summary>The chart as drawn now, at the control's size.</summary>
+    Friend Function RenderImage() As Bitmap
+        Dim bmp As New Bitmap(If(Width > 10, Width, 800), If(Height > 10, Height, 500))
+        Using g = Graphics.FromImage(bmp)
+            g.Clear(If(BackColor.A = 0, Color.White, BackColor))
+            Render(g, New Rectangle(0, 0, bmp.Width, bmp.Height))
+        End Using
+        Return bmp
+    End Function
 
     Friend Function PixelToValue(ByVal axis As Axis, ByVal position As Double) As Double
         Dim f = BuildFrame(MeasureGraphics(), ClientRectangle)

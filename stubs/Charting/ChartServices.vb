@@ -183,16 +183,14 @@ Public Class PrintingManager
         PrintDocument.Print()
     End Sub
 
+    ''' <summary>Draws the chart's image scaled into the page's margins (Mono's printing graphics
+    ''' leave text out of a scale transform, so the chart is not drawn on them directly).</summary>
     Private Sub PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs)
-        Dim w = If(mChart.Width > 10, mChart.Width, 800)
-        Dim h = If(mChart.Height > 10, mChart.Height, 500)
-        Dim page = e.MarginBounds
-        Dim scale = Math.Min(page.Width / w, page.Height / h)
-        Dim state = e.Graphics.Save()
-        e.Graphics.TranslateTransform(page.X, page.Y)
-        e.Graphics.ScaleTransform(CSng(scale), CSng(scale))
-        mChart.Render(e.Graphics, New Rectangle(0, 0, w, h))
-        e.Graphics.Restore(state)
+        Using image = mChart.RenderImage()
+            Dim page = e.MarginBounds
+            Dim scale = Math.Min(page.Width / image.Width, page.Height / image.Height)
+            e.Graphics.DrawImage(image, New RectangleF(page.X, page.Y, CSng(image.Width * scale), CSng(image.Height * scale)))
+        End Using
         e.HasMorePages = False
     End Sub
 End Class

@@ -49,11 +49,11 @@ Public Class VisorDatosTests
         End Using
     End Sub
 
-    ''' <summary>Nuevo with mensual.info and both of its series added.</summary>
-    Private Shared Sub CargarMensual(f As Visor_Graficos_DALVOLOR.Form1)
+    ''' <summary>Nuevo with a monthly file (mensual.info unless named) and each of its series added.</summary>
+    Private Shared Sub CargarMensual(f As Visor_Graficos_DALVOLOR.Form1, Optional nombre As String = "mensual.info")
         f.Show()
-        Abrir(Sub() f.NuevoToolStripMenuItem.PerformClick(), Dato("mensual.info"))
-        For i = 0 To 1
+        Abrir(Sub() f.NuevoToolStripMenuItem.PerformClick(), Dato(nombre))
+        For i = 0 To f.Charter_Add1.CB_S8.Items.Count - 1
             f.Charter_Add1.CB_S8.SelectedIndex = i
             f.Charter_Add1.BT_Anyadir.PerformClick()
         Next
@@ -197,10 +197,7 @@ Public Class VisorDatosTests
     <Fact>
     Public Sub AcumuladoAnualGuardaUnUltimoAnyoDeUnMes()
         Using f As New Visor_Graficos_DALVOLOR.Form1
-            f.Show()
-            Abrir(Sub() f.NuevoToolStripMenuItem.PerformClick(), Dato("enero.info"))
-            f.Charter_Add1.CB_S8.SelectedIndex = 0
-            f.Charter_Add1.BT_Anyadir.PerformClick()
+            CargarMensual(f, "enero.info")
             Dim a = f.Charter_Analisis1
             f.TB_Menus.SelectedTab = f.TP_Analisis
             a.CB_Fexas.SelectedIndex = 1

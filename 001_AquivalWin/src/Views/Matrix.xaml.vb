@@ -25,6 +25,8 @@ Public Class Matrix
     Private Sub MyDataGrid_MouseDoubleClick(sender As Object, e As MouseButtonEventArgs) Handles MyDataGrid.MouseDoubleClick
         Dim celda = MyDataGrid.CurrentCell
         Dim row = DirectCast(celda.Item, DataRowView)
+        ' A double-click on a header or an empty area with no current cell has no row to cycle.
+        If row Is Nothing Then Return
         Dim Col = MyDataGrid.Columns.IndexOf(celda.Column)
         Dim linea = row.Row
         Dim newValor As Integer
@@ -94,13 +96,16 @@ Public Class Matrix
                 Dim numLinea = lin.Table.Rows.IndexOf(lin)
                 Dim numColumna = MyDataGrid.Columns.IndexOf(e.Column)
                 Dim c As DataGridCell = DirectCast(MyDataGrid.Columns(numColumna).GetCellContent(it).Parent, DataGridCell)
+                ' The row is not yet written when the edit ends, so a committed edit is read from
+                ' its text box; a cancelled one keeps the row's value.
+                Dim valor As String = If(e.EditAction = DataGridEditAction.Commit, DirectCast(e.EditingElement, TextBox).Text, lin.Table.Rows(numLinea)(numColumna).ToString)
 
                 ' Here 0 is painted DarkGray, while ColorearFila leaves a TipoCelda 0 uncoloured.
-                If lin.Table.Rows(numLinea)(numColumna) = 0 Then
+                If valor.Equals("0") Then
                     c.Background = Brushes.DarkGray
-                ElseIf lin.Table.Rows(numLinea)(numColumna) = 1 Then
+                ElseIf valor.Equals("1") Then
                     c.Background = Brushes.DarkSeaGreen
-                ElseIf lin.Table.Rows(numLinea)(numColumna) = 2 Then
+                ElseIf valor.Equals("2") Then
                     c.Background = Brushes.CornflowerBlue
                 End If
 
@@ -110,9 +115,12 @@ Public Class Matrix
 
     ''' <summary>
     ''' Each handler is removed before it is added, so repeated DataContext changes do not stack
-    ''' duplicate handlers.
+    ''' duplicate handlers, and the model replaced no longer repaints this control.
     ''' </summary>
     Private Sub MatrixUserControl_DataContextChanged(sender As Object, e As DependencyPropertyChangedEventArgs) Handles MatrixUserControl.DataContextChanged
+        If TypeOf e.OldValue Is Modelos.InfoMatrix Then
+            RemoveHandler DirectCast(e.OldValue, Modelos.InfoMatrix).Repintar, New EventHandler(AddressOf ColorearTablaEnetera)
+        End If
         If DataContext IsNot Nothing Then
             Dim iMat = DirectCast(DataContext, Modelos.InfoMatrix)
             If iMat IsNot Nothing Then
@@ -124,25 +132,13 @@ Public Class Matrix
         End If
     End Sub
 
-    Private _countGenerated As Integer
-    Private _totalGenerated As Integer
-
     ''' <summary>
-    ''' The item count is taken at the first ContainersGenerated notification, and the whole table
-    ''' is coloured once that many have arrived. For example, with 3 items colouring happens on the
-    ''' third notification, then both counters reset.
+    ''' The generator reports ContainersGenerated once for each pass, however many rows it made,
+    ''' so the whole table is coloured after every pass.
     ''' </summary>
     Private Sub ListViewStatusChange(sender As Object, e As EventArgs)
         If MyDataGrid.ItemContainerGenerator.Status = GeneratorStatus.ContainersGenerated Then
-            If _totalGenerated = 0 Then
-                _totalGenerated = DirectCast(sender, ItemContainerGenerator).Items.Count
-            End If
-            _countGenerated += 1
-            If _countGenerated = _totalGenerated Then
-                ColorearTablaEnetera(Nothing, New EventArgs)
-                _totalGenerated = 0
-                _countGenerated = 0
-            End If
+            ColorearTablaEnetera(Nothing, New EventArgs)
         End If
     End Sub
 

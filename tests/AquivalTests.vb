@@ -4,7 +4,7 @@ Public Class AquivalTests
     Implements IDisposable
 
     Private ReadOnly _rm As New Resources.ResourceManager("AquivalWin.Resources", GetType(AquivalWin.ViewModels.MainWindowViewModel).Assembly)
-    Friend ReadOnly _dir As String = Path.Combine(Path.GetTempPath(), "aquival_" & Guid.NewGuid().ToString("N"))
+    Friend ReadOnly _dir As String = Path.Combine(Path.GetTempPath(), "aquival " & Guid.NewGuid().ToString("N"))
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If Directory.Exists(_dir) Then Directory.Delete(_dir, True)

@@ -167,7 +167,8 @@ Public Class MainWindowViewModel
             Dim response As System.Windows.MessageBoxResult = CType(MessageBox.Show(My.Resources.Resources.msg_GuardarCambios, My.Resources.Resources.Label_Aquival, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question), System.Windows.MessageBoxResult)
             If response = System.Windows.MessageBoxResult.Yes Then
                 GuardarProject(Nothing)
-                Return True
+                ' A cancelled save dialog leaves the model without a path, and it stays open.
+                Return Not Acuifero.RutaGuardar.Equals(String.Empty)
             ElseIf response = System.Windows.MessageBoxResult.Cancel Then
                 Return False
             End If
@@ -398,6 +399,8 @@ Public Class MainWindowViewModel
                 ' the engine in LanzaAquival.
                 _calculoPrevio = CInt(param)
 
+                ' Busy from here, so a second press before the task starts is ignored.
+                Trabajando = True
                 ' LongRunning gives the wait on the external process its own thread instead of
                 ' holding a thread-pool thread.
                 Task.Factory.StartNew(AddressOf LanzaAquival,
@@ -415,34 +418,42 @@ Public Class MainWindowViewModel
         Trabajando = True
         RaisePropertyChanged("Trabajando")
 
-        ' The working directory is process-wide. The engine inherits it and gets only the bare
-        ' file name, so it resolves files in the model folder.
-        Directory.SetCurrentDirectory(Path.GetDirectoryName(Acuifero.RutaGuardar))
+        Try
+            ' The working directory is process-wide. The engine inherits it and gets only the bare
+            ' file name, so it resolves files in the model folder.
+            Directory.SetCurrentDirectory(Path.GetDirectoryName(Acuifero.RutaGuardar))
 
-        ' The engine is looked up only next to this application's executable, not on PATH or in
-        ' the model folder.
-        Dim aquival As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Aquival210.exe")
+            ' The engine is looked up only next to this application's executable, not on PATH or in
+            ' the model folder.
+            Dim aquival As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Aquival210.exe")
 
-        If Not File.Exists(aquival) Then
-            MostrarMensaje(My.Resources.Resources.msg_NoAquival210, New EventArgs)
-            Trabajando = False
-            RaisePropertyChanged("Trabajando")
-            Return
-        End If
+            If Not File.Exists(aquival) Then
+                MostrarMensaje(My.Resources.Resources.msg_NoAquival210, New EventArgs)
+                Trabajando = False
+                RaisePropertyChanged("Trabajando")
+                Return
+            End If
 
-        Dim proceso As New Process
-        With proceso.StartInfo
-            .FileName = aquival
-            ' Example: mode 2 with save path C:\m\pozo 1.aqv gives the arguments 2 "pozo 1.aqv".
-            ' The quotes keep a name with spaces as one argument.
-            .Arguments = _calculoPrevio & " """ & Path.GetFileName(Acuifero.RutaGuardar) & """"
-            .WindowStyle = ProcessWindowStyle.Hidden
-        End With
+            Using proceso As New Process
+                With proceso.StartInfo
+                    .FileName = aquival
+                    ' Example: mode 2 with save path C:\m\pozo 1.aqv gives the arguments 2 "pozo 1.aqv".
+                    ' The quotes keep a name with spaces as one argument.
+                    .Arguments = _calculoPrevio & " """ & Path.GetFileName(Acuifero.RutaGuardar) & """"
+                    .WindowStyle = ProcessWindowStyle.Hidden
+                End With
 
-        proceso.Start()
-        ' This blocks until the engine ends. The finished message is shown whatever its exit code.
-        proceso.WaitForExit()
-        MostrarMensaje(My.Resources.Resources.msg_CalculoRealizado, New EventArgs)
+                proceso.Start()
+                ' This blocks until the engine ends. The finished message is shown whatever its exit
+                ' code.
+                proceso.WaitForExit()
+            End Using
+            MostrarMensaje(My.Resources.Resources.msg_CalculoRealizado, New EventArgs)
+        Catch ex As Exception
+            ' A model folder that is gone or an engine that cannot start is reported, and the
+            ' model is no longer busy.
+            MostrarMensaje(ex.Message, New EventArgs)
+        End Try
 
         Trabajando = False
         RaisePropertyChanged("Trabajando")
@@ -477,8 +488,9 @@ Public Class MainWindowViewModel
 
         Acuifero.ValidarModelo()
 
-        ' The log is read from the model folder, so the model must have a save path first.
-        Process.Start("Notepad.exe", Path.Combine(Path.GetDirectoryName(Acuifero.RutaGuardar), "validacion.log"))
+        ' The log is read from the model folder, so the model must have a save path first. The
+        ' quotes keep a path with spaces as one argument.
+        Process.Start("Notepad.exe", """" & Path.Combine(Path.GetDirectoryName(Acuifero.RutaGuardar), "validacion.log") & """")
     End Sub
 #End Region
 
@@ -513,8 +525,8 @@ Public Class MainWindowViewModel
             Return
         End If
 
-        ' The viewer is given Aquival.info from the model folder.
-        Process.Start(visor, Path.Combine(Path.GetDirectoryName(Acuifero.RutaGuardar), "Aquival.info"))
+        ' The viewer is given Aquival.info from the model folder, quoted as one argument.
+        Process.Start(visor, """" & Path.Combine(Path.GetDirectoryName(Acuifero.RutaGuardar), "Aquival.info") & """")
     End Sub
 #End Region
 

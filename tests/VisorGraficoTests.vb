@@ -234,6 +234,14 @@ Public Class VisorGraficoTests
             Assert.Equal(1, f.Charter_Edicion1.CB_Series.SelectedIndex)
             g.BorrarToolStripMenuItem.PerformClick()
             Assert.Equal({"Embalse A"}, c.Series.Select(Function(s) s.Name))
+            ' An observed series of two points, after one of three, copies its two rows.
+            TestUtil.Dismiss(Sub() f.DatosObservadosToolStripMenuItem.PerformClick(), Responde(Dato("obs_dos.info")))
+            f.Charter_Observados1.BT_Add.PerformClick()
+            Dim o = Busca(c, DataVisualization.Charting.ChartElementType.LegendItem, "Observado A")
+            Raton(c, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, o.X, o.Y, 0))
+            g.CMS_Leyenda.Close()
+            g.CopiarToolStripMenuItem.PerformClick()
+            Assert.Equal({"2", "3"}, Clipboard.GetText().Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries).Skip(1).Select(Function(l) l.Split(vbTab)(1)))
         End Using
     End Sub
 

@@ -2453,7 +2453,7 @@ Public Class Charter_Grafico
 
         ' ExportSeriesValues gives one table per series, in series order, so the table index is
         ' the series index.
-        For i As Integer = 0 To Tabla.Tables(0).Rows.Count - 1
+        For i As Integer = 0 To Tabla.Tables(Chart1.Series.IndexOf(result.Series.Name.ToString)).Rows.Count - 1
 
 
             datos = datos & Tabla.Tables(Chart1.Series.IndexOf(result.Series.Name.ToString)).Rows(i)(0).ToString & vbTab & Tabla.Tables(Chart1.Series.IndexOf(result.Series.Name.ToString)).Rows(i)(1).ToString

@@ -180,6 +180,10 @@ Public Class VisorDatosTests
             t.TB_NumDecimales.Text = "1"
             Invocar(t.TB_NumDecimales, "OnKeyUp", New KeyEventArgs(Keys.Enter))
             Assert.Equal(0.0, Columna(t.DG_Garantias, 1)(7))
+            ' More than fifteen decimals, more than rounding takes, shows fifteen.
+            t.TB_NumDecimales.Text = "16"
+            Invocar(t.TB_NumDecimales, "OnKeyUp", New KeyEventArgs(Keys.Enter))
+            Assert.Equal(("15", 0.04), (t.TB_NumDecimales.Text, CDbl(Columna(t.DG_Garantias, 1)(7))))
             t.ParentForm.Close()
             ' Ungrouped, the chart's BT_Table shows hydrological years October to September, totals and averages.
             a.CB_Agrupac.SelectedIndex = 0

@@ -265,7 +265,8 @@ Public Class TablaResumen
 
     ''' <summary>
     ''' Runs when the box loses focus, not on each keystroke. Text that is not a whole number
-    ''' becomes 0, and negative values are raised to 0.
+    ''' becomes 0, negative values are raised to 0 and values above 15, the most Math.Round
+    ''' takes, are lowered to 15.
     ''' </summary>
     Private Sub TB_NumDecimales_TextChanged(sender As Object, e As EventArgs) Handles TB_NumDecimales.Leave
         Try
@@ -274,6 +275,7 @@ Public Class TablaResumen
             TB_NumDecimales.Text = 0
         End Try
         If TB_NumDecimales.Text < 0 Then TB_NumDecimales.Text = 0
+        If TB_NumDecimales.Text > 15 Then TB_NumDecimales.Text = 15
         mDecimales = TB_NumDecimales.Text
         ' Rebuilds both tables with the new number of decimals.
         CB_Series_SelectedIndexChanged(New Object, New EventArgs)

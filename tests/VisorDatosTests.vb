@@ -234,6 +234,13 @@ Public Class VisorDatosTests
             Assert.Equal({Drawing.Color.FromArgb(200, 0, 0), Drawing.Color.FromArgb(0, 255, 0), Drawing.Color.FromArgb(0, 0, 255)}, c.Series.Select(Function(s) s.Color))
             Assert.Equal({20.0, 21, 22, 23}, Valores(c.Series(1)))
             Assert.Equal(Res("tituloVolumen"), f.Charter_Grafico1.TituloEjeY)
+            ' Edición renames a series, which keeps its chart type.
+            f.TB_Menus.SelectedTab = f.TP_Edition
+            f.Charter_Edicion1.CB_Series.SelectedIndex = 0
+            f.Charter_Edicion1.TB_Nombre.Text = "Diez"
+            Assert.Equal("", TestUtil.Dismiss(Sub() f.Charter_Edicion1.BT_Guardar.PerformClick()))
+            Assert.Equal(("Diez", DataVisualization.Charting.SeriesChartType.Line), (c.Series(0).Name, c.Series(0).ChartType))
+            f.TB_Menus.SelectedTab = f.TP_DatosSimul
             ' Monthly: one non-exceedance curve per chosen month, x = 100 - VALORESX.
             ad.CB_SR_Mensual.Checked = True
             Assert.Empty(c.Series)

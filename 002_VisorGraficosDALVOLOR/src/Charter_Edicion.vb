@@ -71,7 +71,7 @@ Public Class Charter_Edicion
                 tipoeje = CambiaTipoGraf(CB_TipoCurva.SelectedIndex)
             Else
                 ' With the type combo hidden (Simrisk), the series keeps its current chart type.
-                tipoeje = GrafPrincipal.Chart1.Series(TB_Nombre.Text).ChartType
+                tipoeje = GrafPrincipal.Chart1.Series(CB_Series.SelectedItem.ToString).ChartType
             End If
             ' -1 stays only for types other than Line or Point, and in that case 0 is passed
             ' instead.

@@ -210,6 +210,13 @@ Public Class VisorDatosTests
             Dim s = f.Charter_Grafico1.Chart1.Series(0)
             Assert.Equal({3.0, 4}, Valores(s))
             Assert.Equal(New Date(2001, 1, 1).ToOADate(), s.Points(1).XValue)
+            ' A file of one month gives that month's sum.
+            CargarMensual(f, "uno.info")
+            f.TB_Menus.SelectedTab = f.TP_Analisis
+            a.CB_Fexas.SelectedIndex = 1
+            a.CB_Agrupac.SelectedIndex = 0
+            a.BT_Mostrar.PerformClick()
+            Assert.Equal({4.0}, Valores(f.Charter_Grafico1.Chart1.Series(0)))
         End Using
     End Sub
 

@@ -666,7 +666,7 @@ Public Class Charter_Grafico
                 Else
                     Dim contay = 0R
                     Dim contax = 0
-                    Dim nuevo = False
+                    Dim nuevo = True
                     Dim StringRango = rangog(aTipoG, 0)
 
                     ' Accumulation: consecutive points whose key rangog(aTipoG, k) is equal are

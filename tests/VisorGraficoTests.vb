@@ -270,6 +270,10 @@ Public Class VisorGraficoTests
             Dim copia = Application.OpenForms.Cast(Of Form).Single(Function(x) x.Text = "Second_eGraf 1")
             Dim otro = CType(copia.Controls(0), Visor_Graficos_DALVOLOR.Charter_Grafico)
             Assert.Equal({20.0, 21.0, 22.0}, otro.Chart1.Series("Embalse B").Points.Select(Function(q) q.YValues(0)))
+            ' The copy's template names the results file, as the first window's does.
+            Dim plant = Path.Combine(_dir, "copia.gat")
+            TestUtil.Dismiss(Sub() otro.GuardarPlantillaToolStripMenuItem.PerformClick(), Responde(plant))
+            Assert.Contains("<ARCHIVO>" & g.Arch1 & "</ARCHIVO>", File.ReadAllText(plant))
             copia.Close()
         End Using
     End Sub

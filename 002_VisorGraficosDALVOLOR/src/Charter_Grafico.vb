@@ -1969,8 +1969,8 @@ Public Class Charter_Grafico
     End Sub
 
     Public Sub Chart1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Chart1.DoubleClick
-        ' Only the chart on the first open form spawns copies. The copy gets its data reader and a
-        ' serialized copy of the series, but no module objects.
+        ' Only the chart on the first open form spawns copies. The copy gets its data reader, the
+        ' file paths and a serialized copy of the series, but no module objects.
         If Me.ParentForm Is Application.OpenForms(0) Then
 
             secondChart += 1
@@ -1980,6 +1980,8 @@ Public Class Charter_Grafico
             grafico.Parent = formulario
             grafico.Dock = DockStyle.Fill
             grafico.AsignarDatos = LectorDatos
+            grafico.Arch1 = Arch1
+            grafico.Arch2 = Arch2
             Me.CopiarSeries = grafico
             formulario.Text = "Second_eGraf " & secondChart
             formulario.Icon = Me.ParentForm.Icon

@@ -122,6 +122,25 @@ Public Class VisorDatosTests
         End Using
     End Sub
 
+    ' A project drawn in bars: a series edited keeping its bars is accepted.
+    <Fact>
+    Public Sub ProyectoEnBarrasSeEditaSinCambiarDeTipo()
+        Dim gat = Path.GetTempFileName()
+        File.WriteAllText(gat, "<EGRAF><ARCHIVO>" & Dato("mensual.info") & "</ARCHIVO><SERIES><NUMERO>2</NUMERO>" &
+                          String.Concat({0, 1}.Select(Function(i) $"<NOMBRE>S{i}</NOMBRE><RESULTADO>{i}</RESULTADO><TIPO_GRAF>7</TIPO_GRAF><EJE>0</EJE><COLOR>-16776961</COLOR>")) &
+                          "</SERIES><PERIOACUM>0</PERIOACUM><TIPOACUM>0</TIPOACUM><MESHIDRO>0</MESHIDRO></EGRAF>")
+        Using f = Arranca(gat)
+            Dim ed = f.Charter_Edicion1, s = f.Charter_Grafico1.Chart1.Series
+            f.TB_Menus.SelectedTab = f.TP_Edition
+            ed.CB_Series.SelectedIndex = 1
+            ed.TB_Nombre.Text = "Nuevo"
+            Assert.Equal("", TestUtil.Dismiss(Sub() ed.BT_Guardar.PerformClick()))
+            Assert.Equal(("Nuevo", DataVisualization.Charting.SeriesChartType.Bar), (s(1).Name, s(1).ChartType))
+            f.Charter_Grafico1.LimpiarGrafico()
+        End Using
+        File.Delete(gat)
+    End Sub
+
     <Fact>
     Public Sub SinSeriesAnalisisYTablaLoAvisan()
         Using f As New Visor_Graficos_DALVOLOR.Form1

@@ -139,7 +139,7 @@ Public Class Charter_Edicion
                     Return (False)
                 End If
                 ' With more than one series, bars (index 3) cannot be mixed. barras holds whether
-                ' the last accepted type in this panel was bars. It is not read from the chart.
+                ' the selected series is drawn as bars, read from the chart when it is selected.
                 If CB_Series.Items.Count > 1 Then
                     If barras = True Then
                         If CB_TipoCurva.SelectedIndex <> 3 Then
@@ -154,7 +154,7 @@ Public Class Charter_Edicion
                         End If
                     End If
                 End If
-                ' barras is updated only after the type passes the check above.
+                ' Once the type passes the check above, barras follows it.
                 If CB_TipoCurva.SelectedIndex = 3 Then
                     barras = True
                 Else
@@ -195,6 +195,7 @@ Public Class Charter_Edicion
         ' enum names.
         Dim tipografico = GrafPrincipal.Chart1.Series(TB_Nombre.Text).ChartType.ToString()
         SelectTipoGrafico(tipografico)
+        barras = (tipografico = "Bar")
 
         If tipografico = "Line" Then
             Dim tipocurva = GrafPrincipal.Chart1.Series(TB_Nombre.Text).BorderDashStyle.ToString()

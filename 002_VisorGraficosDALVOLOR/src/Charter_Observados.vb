@@ -152,7 +152,7 @@ Partial Public Class Charter_Observados
         ' CodOrden records each row's position before the optional sort below. This lets anyadir
         ' still report the original row after the rows are reordered.
         DT_Contenido.Columns.Add(codigoOrden)
-        For t As Integer = 0 To DT_Codigos.Rows.Count - 1
+        For t As Integer = 0 To DT_Contenido.Rows.Count - 1
             DT_Contenido.Rows(t).Item("CodOrden") = t
         Next
 

@@ -337,7 +337,7 @@ Public Class Charter_Grafico
                 Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "yyyy"
             Case TipoSeries.SerieHoraria
                 Chart1.Series(nameSer).XValueType = DataVisualization.Charting.ChartValueType.DateTime
-                Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "hh:00" & vbCrLf & "dd/MM/yyyy"
+                Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "HH:00" & vbCrLf & "dd/MM/yyyy"
             Case TipoSeries.SerieString
                 Chart1.Series(nameSer).XValueType = DataVisualization.Charting.ChartValueType.Auto
         End Select
@@ -656,7 +656,7 @@ Public Class Charter_Grafico
                             Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "yyyy"
                         Case TipoSeries.SerieHoraria
 
-                            Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "hh:00" & vbCrLf & "dd/MM/yyyy"
+                            Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "HH:00" & vbCrLf & "dd/MM/yyyy"
                         Case Else
 
 
@@ -844,7 +844,7 @@ Public Class Charter_Grafico
                                 Case 0
                                     RangoX(contay) = Convert.ToDateTime(rangog(0, Convert.ToInt32(actual)) & ":00")
 
-                                    Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "hh:mm"
+                                    Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "HH:mm"
                                     TipoDeSerie = TipoSeries.SerieHoraria
                                 Case 1
                                     RangoX(contay) = Convert.ToDateTime(rangog(1, Convert.ToInt32(actual)) & "-1-2000")

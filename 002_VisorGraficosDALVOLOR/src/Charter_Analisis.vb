@@ -121,11 +121,11 @@ Public Class Charter_Analisis
     End Sub
 
     Private Sub BT_GenerarGD_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BT_GenerarGD.Click
-        ' DoEvents lets the disabled button repaint before the long synchronous GenerarGD blocks
-        ' the UI thread.
+        ' DoEvents lets the disabled button repaint with its generating text before the long
+        ' synchronous GenerarGD blocks the UI thread.
         BT_GenerarGD.Enabled = False
-        Application.DoEvents()
         BT_GenerarGD.Text = My.Resources.botonGenerando
+        Application.DoEvents()
         LectorDatos.GenerarGD()
         BT_GenerarGD.Text = My.Resources.botonGenerar
         BT_GenerarGD.Enabled = True

@@ -368,8 +368,8 @@ Public Class Charter_Edicion
 
 
     ''' <summary>
-    ''' The style combo exists only for Point and Line. Its items are rebuilt for each, so the old
-    ''' selection is lost.
+    ''' The style combo exists only for Point and Line, and stays hidden in Simrisk mode. Its items
+    ''' are rebuilt for each, so the old selection is lost.
     ''' </summary>
     Private Sub CB_TipoCurva_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles CB_TipoCurva.SelectedIndexChanged
         Select Case CB_TipoCurva.SelectedIndex
@@ -386,8 +386,8 @@ Public Class Charter_Edicion
 
     Public Sub MuestraCB_Linea()
 
-        LB_TipoCurv.Visible = True
-        CB_TipoLinea.Visible = True
+        LB_TipoCurv.Visible = Not Simrisk
+        CB_TipoLinea.Visible = Not Simrisk
         LB_TipoCurv.Text = My.Resources.TipoLinea
         CB_TipoLinea.Items.Clear()
 
@@ -398,8 +398,8 @@ Public Class Charter_Edicion
         CB_TipoLinea.Items.Add(My.Resources.LineaP)
     End Sub
     Public Sub MuestraCB_Punto()
-        LB_TipoCurv.Visible = True
-        CB_TipoLinea.Visible = True
+        LB_TipoCurv.Visible = Not Simrisk
+        CB_TipoLinea.Visible = Not Simrisk
         LB_TipoCurv.Text = My.Resources.TipoPunto
         CB_TipoLinea.Items.Clear()
         CB_TipoLinea.Items.Add("Circle")

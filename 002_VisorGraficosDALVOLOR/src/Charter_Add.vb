@@ -627,8 +627,9 @@ Public Class Charter_Add
                 If modNum = 0 Then
                     ' CB_S8.SelectedValue is used as the column index into CodResult, so it must
                     ' lie between 0 and 150. CodResult is filled only in row 0 and only when
-                    ' CodDALVOLOR <> -1.
+                    ' CodDALVOLOR <> -1; a lookup that selects nothing falls back to the first item.
                     CB_S6.SelectedValue = CodResult(modNum, CB_S8.SelectedValue)
+                    If CB_S6.SelectedIndex = -1 Then CB_S6.SelectedIndex = 0
                 Else
                     CB_S6.SelectedIndex = 0
                 End If

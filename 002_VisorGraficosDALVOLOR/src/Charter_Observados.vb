@@ -478,9 +478,10 @@ Partial Public Class Charter_Observados
                     End Select
                     ' While FromDALVOLOR is set, this level is preselected by the result code mapped
                     ' from the chosen type instead of by position. The type value must be an
-                    ' integer from 0 to 150. Only row 0 of CodResult is filled, so for GESCAL and
-                    ' SIMRISK the lookup gives 0.
+                    ' integer from 0 to 150. Only row 0 of CodResult is filled, and only in code
+                    ' mode, so a lookup that selects nothing falls back to the first item.
                     CB_S6.SelectedValue = CodResult(Model, CInt(CB_S8.SelectedValue))
+                    If CB_S6.SelectedIndex = -1 Then CB_S6.SelectedIndex = 0
                 Else
                     CB_S6.SelectedIndex = 0
                 End If

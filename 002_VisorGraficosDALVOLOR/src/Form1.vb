@@ -448,9 +448,9 @@ Public Class Form1
     End Sub
     Private Sub ManualToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ManualToolStripMenuItem.Click
         Try
-            ' Resolved against the current directory, not the executable's folder. A missing file
-            ' or no PDF handler shows NoManual.
-            System.Diagnostics.Process.Start(Directory.GetCurrentDirectory.ToString & "\Manual_eGraf.pdf")
+            ' Resolved against the executable's folder, whatever the current directory. A missing
+            ' file or no PDF handler shows NoManual.
+            System.Diagnostics.Process.Start(My.Application.Info.DirectoryPath & "\Manual_eGraf.pdf")
         Catch ex As Exception
             MsgBox(My.Resources.NoManual, MsgBoxStyle.OkOnly, My.Resources.Atencion)
         End Try

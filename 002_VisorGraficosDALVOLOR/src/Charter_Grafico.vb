@@ -1571,12 +1571,13 @@ Public Class Charter_Grafico
             Exit Sub
         End If
 
-        ' On the first zoom the view size starts at each axis maximum. inicio stays False until
-        ' ZoomOut or ZoomToExtend reaches full extent.
+        ' On the first zoom the view size starts at each axis maximum, the X axes' at their range
+        ' (a date axis' maximum is a day number). inicio stays False until ZoomOut or
+        ' ZoomToExtend reaches full extent.
         If inicio = True Then
 
-            Chart1.ChartAreas(0).AxisX.ScaleView.Size = Chart1.ChartAreas(0).AxisX.Maximum
-            Chart1.ChartAreas(0).AxisX2.ScaleView.Size = Chart1.ChartAreas(0).AxisX2.Maximum
+            Chart1.ChartAreas(0).AxisX.ScaleView.Size = Chart1.ChartAreas(0).AxisX.Maximum - Chart1.ChartAreas(0).AxisX.Minimum
+            Chart1.ChartAreas(0).AxisX2.ScaleView.Size = Chart1.ChartAreas(0).AxisX2.Maximum - Chart1.ChartAreas(0).AxisX2.Minimum
             Chart1.ChartAreas(0).AxisY.ScaleView.Size = Chart1.ChartAreas(0).AxisY.Maximum
             Chart1.ChartAreas(0).AxisY2.ScaleView.Size = Chart1.ChartAreas(0).AxisY2.Maximum
 
@@ -1625,13 +1626,13 @@ Public Class Charter_Grafico
         End If
 
         ' Once the X view is as wide as the axis, the zoom is reset and the next ZoomIn starts
-        ' again from the axis maximum.
-        If Chart1.ChartAreas(0).AxisX.ScaleView.Size >= Chart1.ChartAreas(0).AxisX.Maximum Then
+        ' again from the whole axis.
+        If Chart1.ChartAreas(0).AxisX.ScaleView.Size >= Chart1.ChartAreas(0).AxisX.Maximum - Chart1.ChartAreas(0).AxisX.Minimum Then
             Chart1.ChartAreas(0).AxisX.ScaleView.ZoomReset()
             inicio = True
 
         End If
-        If Chart1.ChartAreas(0).AxisX2.ScaleView.Size > 0 And Chart1.ChartAreas(0).AxisX2.ScaleView.Size >= Chart1.ChartAreas(0).AxisX2.Maximum Then
+        If Chart1.ChartAreas(0).AxisX2.ScaleView.Size > 0 And Chart1.ChartAreas(0).AxisX2.ScaleView.Size >= Chart1.ChartAreas(0).AxisX2.Maximum - Chart1.ChartAreas(0).AxisX2.Minimum Then
             Chart1.ChartAreas(0).AxisX2.ScaleView.ZoomReset()
             inicio = True
 

@@ -543,7 +543,7 @@ Public Class Charter_Grafico
 
             value.Chart1.Legends(0).CustomItems.Clear()
 
-            Chart1.ChartAreas(0).AxisX.IntervalAutoMode = -1
+            Chart1.ChartAreas(0).AxisX.IntervalAutoMode = DataVisualization.Charting.IntervalAutoMode.VariableCount
 
         End Set
     End Property

@@ -122,6 +122,25 @@ Public Class VisorDatosTests
         End Using
     End Sub
 
+    ' A project drawn in bars: a series edited keeping its bars is accepted.
+    <Fact>
+    Public Sub ProyectoEnBarrasSeEditaSinCambiarDeTipo()
+        Dim gat = Path.GetTempFileName()
+        File.WriteAllText(gat, "<EGRAF><ARCHIVO>" & Dato("mensual.info") & "</ARCHIVO><SERIES><NUMERO>2</NUMERO>" &
+                          String.Concat({0, 1}.Select(Function(i) $"<NOMBRE>S{i}</NOMBRE><RESULTADO>{i}</RESULTADO><TIPO_GRAF>7</TIPO_GRAF><EJE>0</EJE><COLOR>-16776961</COLOR>")) &
+                          "</SERIES><PERIOACUM>0</PERIOACUM><TIPOACUM>0</TIPOACUM><MESHIDRO>0</MESHIDRO></EGRAF>")
+        Using f = Arranca(gat)
+            Dim ed = f.Charter_Edicion1, s = f.Charter_Grafico1.Chart1.Series
+            f.TB_Menus.SelectedTab = f.TP_Edition
+            ed.CB_Series.SelectedIndex = 1
+            ed.TB_Nombre.Text = "Nuevo"
+            Assert.Equal("", TestUtil.Dismiss(Sub() ed.BT_Guardar.PerformClick()))
+            Assert.Equal(("Nuevo", DataVisualization.Charting.SeriesChartType.Bar), (s(1).Name, s(1).ChartType))
+            f.Charter_Grafico1.LimpiarGrafico()
+        End Using
+        File.Delete(gat)
+    End Sub
+
     <Fact>
     Public Sub SinSeriesAnalisisYTablaLoAvisan()
         Using f As New Visor_Graficos_DALVOLOR.Form1
@@ -180,6 +199,10 @@ Public Class VisorDatosTests
             t.TB_NumDecimales.Text = "1"
             Invocar(t.TB_NumDecimales, "OnKeyUp", New KeyEventArgs(Keys.Enter))
             Assert.Equal(0.0, Columna(t.DG_Garantias, 1)(7))
+            ' More than fifteen decimals, more than rounding takes, shows fifteen.
+            t.TB_NumDecimales.Text = "16"
+            Invocar(t.TB_NumDecimales, "OnKeyUp", New KeyEventArgs(Keys.Enter))
+            Assert.Equal(("15", 0.04), (t.TB_NumDecimales.Text, CDbl(Columna(t.DG_Garantias, 1)(7))))
             t.ParentForm.Close()
             ' Ungrouped, the chart's BT_Table shows hydrological years October to September, totals and averages.
             a.CB_Agrupac.SelectedIndex = 0
@@ -206,6 +229,13 @@ Public Class VisorDatosTests
             Dim s = f.Charter_Grafico1.Chart1.Series(0)
             Assert.Equal({3.0, 4}, Valores(s))
             Assert.Equal(New Date(2001, 1, 1).ToOADate(), s.Points(1).XValue)
+            ' A file of one month gives that month's sum.
+            CargarMensual(f, "uno.info")
+            f.TB_Menus.SelectedTab = f.TP_Analisis
+            a.CB_Fexas.SelectedIndex = 1
+            a.CB_Agrupac.SelectedIndex = 0
+            a.BT_Mostrar.PerformClick()
+            Assert.Equal({4.0}, Valores(f.Charter_Grafico1.Chart1.Series(0)))
         End Using
     End Sub
 
@@ -230,6 +260,13 @@ Public Class VisorDatosTests
             Assert.Equal({Drawing.Color.FromArgb(200, 0, 0), Drawing.Color.FromArgb(0, 255, 0), Drawing.Color.FromArgb(0, 0, 255)}, c.Series.Select(Function(s) s.Color))
             Assert.Equal({20.0, 21, 22, 23}, Valores(c.Series(1)))
             Assert.Equal(Res("tituloVolumen"), f.Charter_Grafico1.TituloEjeY)
+            ' Edición renames a series, which keeps its chart type.
+            f.TB_Menus.SelectedTab = f.TP_Edition
+            f.Charter_Edicion1.CB_Series.SelectedIndex = 0
+            f.Charter_Edicion1.TB_Nombre.Text = "Diez"
+            Assert.Equal("", TestUtil.Dismiss(Sub() f.Charter_Edicion1.BT_Guardar.PerformClick()))
+            Assert.Equal(("Diez", DataVisualization.Charting.SeriesChartType.Line), (c.Series(0).Name, c.Series(0).ChartType))
+            f.TB_Menus.SelectedTab = f.TP_DatosSimul
             ' Monthly: one non-exceedance curve per chosen month, x = 100 - VALORESX.
             ad.CB_SR_Mensual.Checked = True
             Assert.Empty(c.Series)

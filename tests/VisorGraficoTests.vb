@@ -234,6 +234,14 @@ Public Class VisorGraficoTests
             Assert.Equal(1, f.Charter_Edicion1.CB_Series.SelectedIndex)
             g.BorrarToolStripMenuItem.PerformClick()
             Assert.Equal({"Embalse A"}, c.Series.Select(Function(s) s.Name))
+            ' An observed series of two points, after one of three, copies its two rows.
+            TestUtil.Dismiss(Sub() f.DatosObservadosToolStripMenuItem.PerformClick(), Responde(Dato("obs_dos.info")))
+            f.Charter_Observados1.BT_Add.PerformClick()
+            Dim o = Busca(c, DataVisualization.Charting.ChartElementType.LegendItem, "Observado A")
+            Raton(c, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, o.X, o.Y, 0))
+            g.CMS_Leyenda.Close()
+            g.CopiarToolStripMenuItem.PerformClick()
+            Assert.Equal({"2", "3"}, Clipboard.GetText().Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries).Skip(1).Select(Function(l) l.Split(vbTab)(1)))
         End Using
     End Sub
 
@@ -262,6 +270,10 @@ Public Class VisorGraficoTests
             Dim copia = Application.OpenForms.Cast(Of Form).Single(Function(x) x.Text = "Second_eGraf 1")
             Dim otro = CType(copia.Controls(0), Visor_Graficos_DALVOLOR.Charter_Grafico)
             Assert.Equal({20.0, 21.0, 22.0}, otro.Chart1.Series("Embalse B").Points.Select(Function(q) q.YValues(0)))
+            ' The copy's template names the results file, as the first window's does.
+            Dim plant = Path.Combine(_dir, "copia.gat")
+            TestUtil.Dismiss(Sub() otro.GuardarPlantillaToolStripMenuItem.PerformClick(), Responde(plant))
+            Assert.Contains("<ARCHIVO>" & g.Arch1 & "</ARCHIVO>", File.ReadAllText(plant))
             copia.Close()
         End Using
     End Sub

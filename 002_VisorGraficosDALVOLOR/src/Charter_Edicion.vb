@@ -71,7 +71,7 @@ Public Class Charter_Edicion
                 tipoeje = CambiaTipoGraf(CB_TipoCurva.SelectedIndex)
             Else
                 ' With the type combo hidden (Simrisk), the series keeps its current chart type.
-                tipoeje = GrafPrincipal.Chart1.Series(TB_Nombre.Text).ChartType
+                tipoeje = GrafPrincipal.Chart1.Series(CB_Series.SelectedItem.ToString).ChartType
             End If
             ' -1 stays only for types other than Line or Point, and in that case 0 is passed
             ' instead.
@@ -139,7 +139,7 @@ Public Class Charter_Edicion
                     Return (False)
                 End If
                 ' With more than one series, bars (index 3) cannot be mixed. barras holds whether
-                ' the last accepted type in this panel was bars. It is not read from the chart.
+                ' the selected series is drawn as bars, read from the chart when it is selected.
                 If CB_Series.Items.Count > 1 Then
                     If barras = True Then
                         If CB_TipoCurva.SelectedIndex <> 3 Then
@@ -154,7 +154,7 @@ Public Class Charter_Edicion
                         End If
                     End If
                 End If
-                ' barras is updated only after the type passes the check above.
+                ' Once the type passes the check above, barras follows it.
                 If CB_TipoCurva.SelectedIndex = 3 Then
                     barras = True
                 Else
@@ -195,6 +195,7 @@ Public Class Charter_Edicion
         ' enum names.
         Dim tipografico = GrafPrincipal.Chart1.Series(TB_Nombre.Text).ChartType.ToString()
         SelectTipoGrafico(tipografico)
+        barras = (tipografico = "Bar")
 
         If tipografico = "Line" Then
             Dim tipocurva = GrafPrincipal.Chart1.Series(TB_Nombre.Text).BorderDashStyle.ToString()
@@ -367,8 +368,8 @@ Public Class Charter_Edicion
 
 
     ''' <summary>
-    ''' The style combo exists only for Point and Line. Its items are rebuilt for each, so the old
-    ''' selection is lost.
+    ''' The style combo exists only for Point and Line, and stays hidden in Simrisk mode. Its items
+    ''' are rebuilt for each, so the old selection is lost.
     ''' </summary>
     Private Sub CB_TipoCurva_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles CB_TipoCurva.SelectedIndexChanged
         Select Case CB_TipoCurva.SelectedIndex
@@ -385,8 +386,8 @@ Public Class Charter_Edicion
 
     Public Sub MuestraCB_Linea()
 
-        LB_TipoCurv.Visible = True
-        CB_TipoLinea.Visible = True
+        LB_TipoCurv.Visible = Not Simrisk
+        CB_TipoLinea.Visible = Not Simrisk
         LB_TipoCurv.Text = My.Resources.TipoLinea
         CB_TipoLinea.Items.Clear()
 
@@ -397,8 +398,8 @@ Public Class Charter_Edicion
         CB_TipoLinea.Items.Add(My.Resources.LineaP)
     End Sub
     Public Sub MuestraCB_Punto()
-        LB_TipoCurv.Visible = True
-        CB_TipoLinea.Visible = True
+        LB_TipoCurv.Visible = Not Simrisk
+        CB_TipoLinea.Visible = Not Simrisk
         LB_TipoCurv.Text = My.Resources.TipoPunto
         CB_TipoLinea.Items.Clear()
         CB_TipoLinea.Items.Add("Circle")

@@ -337,7 +337,7 @@ Public Class Charter_Grafico
                 Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "yyyy"
             Case TipoSeries.SerieHoraria
                 Chart1.Series(nameSer).XValueType = DataVisualization.Charting.ChartValueType.DateTime
-                Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "hh:00" & vbCrLf & "dd/MM/yyyy"
+                Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "HH:00" & vbCrLf & "dd/MM/yyyy"
             Case TipoSeries.SerieString
                 Chart1.Series(nameSer).XValueType = DataVisualization.Charting.ChartValueType.Auto
         End Select
@@ -543,7 +543,7 @@ Public Class Charter_Grafico
 
             value.Chart1.Legends(0).CustomItems.Clear()
 
-            Chart1.ChartAreas(0).AxisX.IntervalAutoMode = -1
+            Chart1.ChartAreas(0).AxisX.IntervalAutoMode = DataVisualization.Charting.IntervalAutoMode.VariableCount
 
         End Set
     End Property
@@ -656,7 +656,7 @@ Public Class Charter_Grafico
                             Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "yyyy"
                         Case TipoSeries.SerieHoraria
 
-                            Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "hh:00" & vbCrLf & "dd/MM/yyyy"
+                            Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "HH:00" & vbCrLf & "dd/MM/yyyy"
                         Case Else
 
 
@@ -666,7 +666,7 @@ Public Class Charter_Grafico
                 Else
                     Dim contay = 0R
                     Dim contax = 0
-                    Dim nuevo = False
+                    Dim nuevo = True
                     Dim StringRango = rangog(aTipoG, 0)
 
                     ' Accumulation: consecutive points whose key rangog(aTipoG, k) is equal are
@@ -844,7 +844,7 @@ Public Class Charter_Grafico
                                 Case 0
                                     RangoX(contay) = Convert.ToDateTime(rangog(0, Convert.ToInt32(actual)) & ":00")
 
-                                    Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "hh:mm"
+                                    Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "HH:mm"
                                     TipoDeSerie = TipoSeries.SerieHoraria
                                 Case 1
                                     RangoX(contay) = Convert.ToDateTime(rangog(1, Convert.ToInt32(actual)) & "-1-2000")
@@ -1571,12 +1571,13 @@ Public Class Charter_Grafico
             Exit Sub
         End If
 
-        ' On the first zoom the view size starts at each axis maximum. inicio stays False until
-        ' ZoomOut or ZoomToExtend reaches full extent.
+        ' On the first zoom the view size starts at each axis maximum, the X axes' at their range
+        ' (a date axis' maximum is a day number). inicio stays False until ZoomOut or
+        ' ZoomToExtend reaches full extent.
         If inicio = True Then
 
-            Chart1.ChartAreas(0).AxisX.ScaleView.Size = Chart1.ChartAreas(0).AxisX.Maximum
-            Chart1.ChartAreas(0).AxisX2.ScaleView.Size = Chart1.ChartAreas(0).AxisX2.Maximum
+            Chart1.ChartAreas(0).AxisX.ScaleView.Size = Chart1.ChartAreas(0).AxisX.Maximum - Chart1.ChartAreas(0).AxisX.Minimum
+            Chart1.ChartAreas(0).AxisX2.ScaleView.Size = Chart1.ChartAreas(0).AxisX2.Maximum - Chart1.ChartAreas(0).AxisX2.Minimum
             Chart1.ChartAreas(0).AxisY.ScaleView.Size = Chart1.ChartAreas(0).AxisY.Maximum
             Chart1.ChartAreas(0).AxisY2.ScaleView.Size = Chart1.ChartAreas(0).AxisY2.Maximum
 
@@ -1625,13 +1626,13 @@ Public Class Charter_Grafico
         End If
 
         ' Once the X view is as wide as the axis, the zoom is reset and the next ZoomIn starts
-        ' again from the axis maximum.
-        If Chart1.ChartAreas(0).AxisX.ScaleView.Size >= Chart1.ChartAreas(0).AxisX.Maximum Then
+        ' again from the whole axis.
+        If Chart1.ChartAreas(0).AxisX.ScaleView.Size >= Chart1.ChartAreas(0).AxisX.Maximum - Chart1.ChartAreas(0).AxisX.Minimum Then
             Chart1.ChartAreas(0).AxisX.ScaleView.ZoomReset()
             inicio = True
 
         End If
-        If Chart1.ChartAreas(0).AxisX2.ScaleView.Size > 0 And Chart1.ChartAreas(0).AxisX2.ScaleView.Size >= Chart1.ChartAreas(0).AxisX2.Maximum Then
+        If Chart1.ChartAreas(0).AxisX2.ScaleView.Size > 0 And Chart1.ChartAreas(0).AxisX2.ScaleView.Size >= Chart1.ChartAreas(0).AxisX2.Maximum - Chart1.ChartAreas(0).AxisX2.Minimum Then
             Chart1.ChartAreas(0).AxisX2.ScaleView.ZoomReset()
             inicio = True
 
@@ -1969,8 +1970,8 @@ Public Class Charter_Grafico
     End Sub
 
     Public Sub Chart1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Chart1.DoubleClick
-        ' Only the chart on the first open form spawns copies. The copy gets its data reader and a
-        ' serialized copy of the series, but no module objects.
+        ' Only the chart on the first open form spawns copies. The copy gets its data reader, the
+        ' file paths and a serialized copy of the series, but no module objects.
         If Me.ParentForm Is Application.OpenForms(0) Then
 
             secondChart += 1
@@ -1980,6 +1981,8 @@ Public Class Charter_Grafico
             grafico.Parent = formulario
             grafico.Dock = DockStyle.Fill
             grafico.AsignarDatos = LectorDatos
+            grafico.Arch1 = Arch1
+            grafico.Arch2 = Arch2
             Me.CopiarSeries = grafico
             formulario.Text = "Second_eGraf " & secondChart
             formulario.Icon = Me.ParentForm.Icon
@@ -2453,7 +2456,7 @@ Public Class Charter_Grafico
 
         ' ExportSeriesValues gives one table per series, in series order, so the table index is
         ' the series index.
-        For i As Integer = 0 To Tabla.Tables(0).Rows.Count - 1
+        For i As Integer = 0 To Tabla.Tables(Chart1.Series.IndexOf(result.Series.Name.ToString)).Rows.Count - 1
 
 
             datos = datos & Tabla.Tables(Chart1.Series.IndexOf(result.Series.Name.ToString)).Rows(i)(0).ToString & vbTab & Tabla.Tables(Chart1.Series.IndexOf(result.Series.Name.ToString)).Rows(i)(1).ToString

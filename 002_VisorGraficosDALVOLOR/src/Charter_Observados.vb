@@ -152,7 +152,7 @@ Partial Public Class Charter_Observados
         ' CodOrden records each row's position before the optional sort below. This lets anyadir
         ' still report the original row after the rows are reordered.
         DT_Contenido.Columns.Add(codigoOrden)
-        For t As Integer = 0 To DT_Codigos.Rows.Count - 1
+        For t As Integer = 0 To DT_Contenido.Rows.Count - 1
             DT_Contenido.Rows(t).Item("CodOrden") = t
         Next
 
@@ -478,9 +478,10 @@ Partial Public Class Charter_Observados
                     End Select
                     ' While FromDALVOLOR is set, this level is preselected by the result code mapped
                     ' from the chosen type instead of by position. The type value must be an
-                    ' integer from 0 to 150. Only row 0 of CodResult is filled, so for GESCAL and
-                    ' SIMRISK the lookup gives 0.
+                    ' integer from 0 to 150. Only row 0 of CodResult is filled, and only in code
+                    ' mode, so a lookup that selects nothing falls back to the first item.
                     CB_S6.SelectedValue = CodResult(Model, CInt(CB_S8.SelectedValue))
+                    If CB_S6.SelectedIndex = -1 Then CB_S6.SelectedIndex = 0
                 Else
                     CB_S6.SelectedIndex = 0
                 End If

@@ -353,7 +353,10 @@ Public Class EditorBDA
             Next
 
             S_SQL &= " )"
-            InserSQL2(S_SQL)
+            If Not InserSQL2(S_SQL) Then
+                CerrarBDA()
+                Return False
+            End If
             S_numFilInsert += 1
         Next
 

@@ -323,9 +323,11 @@ Public Class EditorBDA
 
         'Borrar anteriores
         AbrirBDA()
-        ' The delete runs on its own connection. MiConexion is then reopened for the inserts.
-        InserSQL(S_sqlBorrar)
+        ' The delete runs on its own connection. MiConexion is then reopened for the inserts,
+        ' unless the delete failed.
+        Dim borrado As Boolean = InserSQL(S_sqlBorrar)
         CerrarBDA()
+        If Not borrado Then Return False
 
         AbrirBDA()
         'Inserción de datos en la tabla

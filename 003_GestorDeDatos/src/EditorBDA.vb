@@ -341,7 +341,7 @@ Public Class EditorBDA
             ElseIf (dr(S_Campos(0)).GetType() = System.Type.GetType("System.DBNull")) Then
                 S_SQL &= "Null"
             Else
-                S_SQL &= dr(S_Campos(0))
+                S_SQL &= Convert.ToString(dr(S_Campos(0)), Globalization.CultureInfo.InvariantCulture)
             End If
 
             For t = 1 To S_Campos.Length - 1
@@ -350,7 +350,7 @@ Public Class EditorBDA
                 ElseIf (dr(S_Campos(t)).GetType() = System.Type.GetType("System.DBNull")) Then
                     S_SQL &= ", Null"
                 Else
-                    S_SQL &= ", " & dr(S_Campos(t))
+                    S_SQL &= ", " & Convert.ToString(dr(S_Campos(t)), Globalization.CultureInfo.InvariantCulture)
                 End If
             Next
 

@@ -90,4 +90,14 @@ Public Class GestorDeDatosTests
         Assert.Equal({"2.4", "3.3"}, l.DameSerie(2))
     End Sub
 
+    <Fact>
+    Public Sub ObservadoConFechasDeAniiniYColumnasMesAnio()
+        Dim l As New ControlDatosLib
+        Leer(l, Ruta("mensual.info"))
+        Assert.Equal("", Leer(l, Variante("obs_mensual.info", "<CONFIGTABLA>-2</CONFIGTABLA>", "<CONFIGTABLA>-12</CONFIGTABLA><ANIINI>2000</ANIINI><MESINI>11</MESINI><ANIFIN>2000</ANIFIN><MESFIN>12</MESFIN>"), 1))
+        Assert.True(l.LecturaCorrecta)
+        Assert.Equal({"2.4", "3.3"}, l.DameSerie(2))
+        Assert.Equal(#12/1/2000#, l.DameLeyendaX(2)(1))
+    End Sub
+
 End Class

@@ -337,11 +337,13 @@ Public Class ControlDatosLib
 										Exit Sub
 									Else
 										observados = False
-										' numColumFech is taken with observados False so the
-										' column offset is the one the simulated read used. Then
-										' the flag is set back to True.
-										numColumFech = ConfigTabla(CodFecha_Obs)
+										' ConfigTabla runs with observados False so TipoSerie and
+										' TituloEjeX are set as a simulated read sets them. Then the
+										' flag is set back to True and numColumFech is taken from
+										' the observed file's columns (2 for -11 to -17).
+										ConfigTabla(CodFecha_Obs)
 										observados = True
+										numColumFech = ConfigTabla(CodFecha_Obs)
 									End If
 								Else
 									MsgBox(My.Resources.formatoFechaObs, MsgBoxStyle.Critical, My.Resources.msgAtencion)

@@ -91,6 +91,19 @@ Public Class GestorDeDatosTests
     End Sub
 
     <Fact>
+    Public Sub CodigoCeroSinColumnasX()
+        Dim l As New ControlDatosLib, f = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ordenada.info")
+        IO.File.WriteAllText(f, String.Join(vbCrLf, "<NUMEROSERIES>2</NUMEROSERIES>", "<CONFIGTABLA>0</CONFIGTABLA>", "<TITULOS>", """A""" & vbTab & """B""", "</TITULOS>", "<SERIES>", "1.5" & vbTab & "20", "2.5" & vbTab & "21", "</SERIES>"))
+        Assert.Equal("", Leer(l, f))
+        Assert.True(l.LecturaCorrecta)
+        Assert.Equal({"1.5", "2.5"}, l.DameSerie(0))
+        Assert.Equal(2.0, l.DameLeyendaX(0)(1))
+        Assert.Equal("", Leer(l, f, 1))
+        Assert.True(l.LecturaCorrecta)
+        Assert.Equal({"20", "21"}, l.DameSerie(3))
+    End Sub
+
+    <Fact>
     Public Sub ObservadoConFechasDeAniiniYColumnasMesAnio()
         Dim l As New ControlDatosLib
         Leer(l, Ruta("mensual.info"))

@@ -351,11 +351,11 @@ Public Class ControlDatosLib
 									Exit Sub
 								End If
 							Else
-								' For a simulated code above zero, the observed file must have the
-								' same number of label columns. Example: simulated code 5 with 3
+								' For a simulated code of zero or more, the observed file must have
+								' the same number of label columns. Example: simulated code 5 with 3
 								' series gives 2 columns, so an observed file with 4 series needs
-								' code 6.
-								If numColumFech <> CodFecha_Obs - numResult Then
+								' code 6. Code 0 has no x columns.
+								If numColumFech <> CodFecha_Obs - numResult AndAlso Not (CodFecha_Obs = 0 AndAlso numColumFech = 0) Then
 									MsgBox(My.Resources.formatoFechaObs, MsgBoxStyle.Critical, My.Resources.msgAtencion)
 									LectCorrecta = False
 									Exit Sub
@@ -379,10 +379,10 @@ Public Class ControlDatosLib
 			Cod_fecObs_Refresh = CodFecha_Obs
 			If Not observed Then
 				If CodFecha >= 0 Then
-					' A code of zero or more counts all columns: the label columns are the ones
-					' beyond the series. Example: code 5 with 3 series leaves 2 leading x columns,
-					' read as text.
-					numColumFech = CodFecha - numResult
+					' A code above zero counts all columns: the label columns are the ones beyond
+					' the series. Example: code 5 with 3 series leaves 2 leading x columns, read as
+					' text. Code 0 is an ordered series with no x columns.
+					If CodFecha > 0 Then numColumFech = CodFecha - numResult Else numColumFech = 0
 					TipoSerie = TipoSeries.SerieString
 				Else
 					numColumFech = ConfigTabla(CodFecha)

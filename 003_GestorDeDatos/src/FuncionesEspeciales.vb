@@ -3,8 +3,8 @@ Imports System.Windows.Forms
 Public Class FuncionesEspeciales
 
     ''' <summary>
-    ''' Lines split on LF and cells on tab, as spreadsheets copy. Pasting starts at row 0, cell 1,
-    ''' and cell 0 is left as it is.
+    ''' Lines split on CR LF or LF and cells on tab, as spreadsheets copy. Pasting starts at row 0,
+    ''' cell 1, and cell 0 is left as it is.
     ''' </summary>
     Sub PegarTablaDePortapapeles(ByRef xTabla As DataGridView, ByRef dtOrig As DataTable)
         Try
@@ -15,11 +15,11 @@ Public Class FuncionesEspeciales
                 Dim k As Integer = 1
 
                 If My.Computer.Clipboard.ContainsText() Then
-                    lista = Split(My.Computer.Clipboard.GetText, Chr(10))
+                    lista = Split(My.Computer.Clipboard.GetText.Replace(vbCrLf, vbLf).TrimEnd(Chr(10)), Chr(10))
                     If lista.Count > dtOrig.Rows.Count Then
-                        ' The -1 drops the empty piece after the final newline. Example: three
-                        ' rows plus "a\nb\nc\nd\ne\n" adds two.
-                        For r As Integer = 0 To lista.Count - dtOrig.Rows.Count - 2
+                        ' The final newline is trimmed above, so no empty piece follows. Example:
+                        ' three rows plus "a\nb\nc\nd\ne\n" or "a\nb\nc\nd\ne" adds two.
+                        For r As Integer = 0 To lista.Count - dtOrig.Rows.Count - 1
                             dtOrig.Rows.Add()
 
                         Next
@@ -38,14 +38,14 @@ Public Class FuncionesEspeciales
                                 Next
                             End With
                             i += 1
-                            ' Any error stops the paste silently, and cells already written stay.
-                            If i > .Rows.Count Then Exit For
+                            ' Any error stops the paste and is shown, and cells already written stay.
+                            If i >= .Rows.Count Then Exit For
                         End If
                     Next
                 End If
             End With
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
 End Class

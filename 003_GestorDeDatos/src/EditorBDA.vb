@@ -68,9 +68,10 @@ Public Class EditorBDA
         Try
             da.Fill(dt)
         Catch ex As Exception
-            ' On failure, the exception text is returned in place of a value. No rows returns "".
+            ' On failure, the exception text is shown and Nothing is returned. No rows returns "".
             ' Otherwise only the first column of the first row is returned.
-            Return ex.Message
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
+            Return Nothing
         End Try
 
         If (dt.Rows.Count = 0) Then

@@ -386,6 +386,7 @@ Public Class EditorBDA
 
             Catch ex As Exception
                 MsgBox(ex.Message, MsgBoxStyle.Critical)
+                CerrarBDA()
                 Return Nothing
             End Try
         End Using

@@ -1757,6 +1757,7 @@ salir:
 				End If
 			Catch ex As Exception
 				MsgBox(My.Resources.errorExcelAbierto, MsgBoxStyle.Critical)
+				FormAvisos.Close()
 				Exit Sub
 			End Try
 			Try

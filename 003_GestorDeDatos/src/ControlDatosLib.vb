@@ -2061,7 +2061,7 @@ salir:
 
 			FormAvisos.Visible = False
 			MsgBox(My.Resources.errorExcelGD, MsgBoxStyle.Critical)
-
+			Exit Function
 		End Try
 
 		Dim xlApp As Microsoft.Office.Interop.Excel.Application = New Microsoft.Office.Interop.Excel.Application()

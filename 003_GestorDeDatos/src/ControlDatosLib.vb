@@ -337,11 +337,13 @@ Public Class ControlDatosLib
 										Exit Sub
 									Else
 										observados = False
-										' numColumFech is taken with observados False so the
-										' column offset is the one the simulated read used. Then
-										' the flag is set back to True.
-										numColumFech = ConfigTabla(CodFecha_Obs)
+										' ConfigTabla runs with observados False so TipoSerie and
+										' TituloEjeX are set as a simulated read sets them. Then the
+										' flag is set back to True and numColumFech is taken from
+										' the observed file's columns (2 for -11 to -17).
+										ConfigTabla(CodFecha_Obs)
 										observados = True
+										numColumFech = ConfigTabla(CodFecha_Obs)
 									End If
 								Else
 									MsgBox(My.Resources.formatoFechaObs, MsgBoxStyle.Critical, My.Resources.msgAtencion)
@@ -349,11 +351,11 @@ Public Class ControlDatosLib
 									Exit Sub
 								End If
 							Else
-								' For a simulated code above zero, the observed file must have the
-								' same number of label columns. Example: simulated code 5 with 3
+								' For a simulated code of zero or more, the observed file must have
+								' the same number of label columns. Example: simulated code 5 with 3
 								' series gives 2 columns, so an observed file with 4 series needs
-								' code 6.
-								If numColumFech <> CodFecha_Obs - numResult Then
+								' code 6. Code 0 has no x columns.
+								If numColumFech <> CodFecha_Obs - numResult AndAlso Not (CodFecha_Obs = 0 AndAlso numColumFech = 0) Then
 									MsgBox(My.Resources.formatoFechaObs, MsgBoxStyle.Critical, My.Resources.msgAtencion)
 									LectCorrecta = False
 									Exit Sub
@@ -377,10 +379,10 @@ Public Class ControlDatosLib
 			Cod_fecObs_Refresh = CodFecha_Obs
 			If Not observed Then
 				If CodFecha >= 0 Then
-					' A code of zero or more counts all columns: the label columns are the ones
-					' beyond the series. Example: code 5 with 3 series leaves 2 leading x columns,
-					' read as text.
-					numColumFech = CodFecha - numResult
+					' A code above zero counts all columns: the label columns are the ones beyond
+					' the series. Example: code 5 with 3 series leaves 2 leading x columns, read as
+					' text. Code 0 is an ordered series with no x columns.
+					If CodFecha > 0 Then numColumFech = CodFecha - numResult Else numColumFech = 0
 					TipoSerie = TipoSeries.SerieString
 				Else
 					numColumFech = ConfigTabla(CodFecha)
@@ -1755,6 +1757,7 @@ salir:
 				End If
 			Catch ex As Exception
 				MsgBox(My.Resources.errorExcelAbierto, MsgBoxStyle.Critical)
+				FormAvisos.Close()
 				Exit Sub
 			End Try
 			Try
@@ -2058,7 +2061,7 @@ salir:
 
 			FormAvisos.Visible = False
 			MsgBox(My.Resources.errorExcelGD, MsgBoxStyle.Critical)
-
+			Exit Function
 		End Try
 
 		Dim xlApp As Microsoft.Office.Interop.Excel.Application = New Microsoft.Office.Interop.Excel.Application()

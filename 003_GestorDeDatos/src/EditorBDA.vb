@@ -68,9 +68,10 @@ Public Class EditorBDA
         Try
             da.Fill(dt)
         Catch ex As Exception
-            ' On failure, the exception text is returned in place of a value. No rows returns "".
+            ' On failure, the exception text is shown and Nothing is returned. No rows returns "".
             ' Otherwise only the first column of the first row is returned.
-            Return ex.Message
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
+            Return Nothing
         End Try
 
         If (dt.Rows.Count = 0) Then
@@ -323,9 +324,11 @@ Public Class EditorBDA
 
         'Borrar anteriores
         AbrirBDA()
-        ' The delete runs on its own connection. MiConexion is then reopened for the inserts.
-        InserSQL(S_sqlBorrar)
+        ' The delete runs on its own connection. MiConexion is then reopened for the inserts,
+        ' unless the delete failed.
+        Dim borrado As Boolean = InserSQL(S_sqlBorrar)
         CerrarBDA()
+        If Not borrado Then Return False
 
         AbrirBDA()
         'Inserción de datos en la tabla
@@ -339,7 +342,7 @@ Public Class EditorBDA
             ElseIf (dr(S_Campos(0)).GetType() = System.Type.GetType("System.DBNull")) Then
                 S_SQL &= "Null"
             Else
-                S_SQL &= dr(S_Campos(0))
+                S_SQL &= Convert.ToString(dr(S_Campos(0)), Globalization.CultureInfo.InvariantCulture)
             End If
 
             For t = 1 To S_Campos.Length - 1
@@ -348,12 +351,15 @@ Public Class EditorBDA
                 ElseIf (dr(S_Campos(t)).GetType() = System.Type.GetType("System.DBNull")) Then
                     S_SQL &= ", Null"
                 Else
-                    S_SQL &= ", " & dr(S_Campos(t))
+                    S_SQL &= ", " & Convert.ToString(dr(S_Campos(t)), Globalization.CultureInfo.InvariantCulture)
                 End If
             Next
 
             S_SQL &= " )"
-            InserSQL2(S_SQL)
+            If Not InserSQL2(S_SQL) Then
+                CerrarBDA()
+                Return False
+            End If
             S_numFilInsert += 1
         Next
 
@@ -380,6 +386,7 @@ Public Class EditorBDA
 
             Catch ex As Exception
                 MsgBox(ex.Message, MsgBoxStyle.Critical)
+                CerrarBDA()
                 Return Nothing
             End Try
         End Using

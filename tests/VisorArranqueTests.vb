@@ -108,6 +108,12 @@ Public Class VisorArranqueTests
             f.Charter_Grafico1.LimpiarGrafico()
         End Using
         File.Delete(gat)
+        ' A file with no x columns (code 0) has no grouping titles for the analysis panel.
+        Using f = Arranca(Dato("ordenada.info"))
+            f.Charter_Add1.BT_Anyadir.PerformClick()
+            Assert.Equal({1.5, 2.5}, f.Charter_Grafico1.Chart1.Series.Single().Points.Select(Function(p) p.YValues(0)))
+            f.Charter_Grafico1.LimpiarGrafico()
+        End Using
     End Sub
 
     <Fact>

@@ -28,7 +28,7 @@ Public Class Charter_Analisis
 
     ''' <summary>
     ''' Not wired to the Load event; call it after AsignarDatos and after the From flags are set,
-    ''' since both are read here. An empty title list makes SelectedIndex = 0 throw.
+    ''' since both are read here. A file with no x columns has no titles, and nothing is selected.
     ''' </summary>
     Sub Charter_Analisis_Load()
 
@@ -46,7 +46,7 @@ Public Class Charter_Analisis
         Next
 
         ' Y Seleccionamos el Primero de ellos
-        CB_Fexas.SelectedIndex = 0
+        If CB_Fexas.Items.Count > 0 Then CB_Fexas.SelectedIndex = 0
         ' This fires MostrarMesHidrologico again; the earlier call ran while CB_Agrupac was still
         ' -1.
         CB_Agrupac.SelectedIndex = 0

@@ -92,8 +92,7 @@ Public Class GestorDeDatosTests
 
     <Fact>
     Public Sub CodigoCeroSinColumnasX()
-        Dim l As New ControlDatosLib, f = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ordenada.info")
-        IO.File.WriteAllText(f, String.Join(vbCrLf, "<NUMEROSERIES>2</NUMEROSERIES>", "<CONFIGTABLA>0</CONFIGTABLA>", "<TITULOS>", """A""" & vbTab & """B""", "</TITULOS>", "<SERIES>", "1.5" & vbTab & "20", "2.5" & vbTab & "21", "</SERIES>"))
+        Dim l As New ControlDatosLib, f = TestUtil.Dato("ordenada.info")
         Assert.Equal("", Leer(l, f))
         Assert.True(l.LecturaCorrecta)
         Assert.Equal({"1.5", "2.5"}, l.DameSerie(0))

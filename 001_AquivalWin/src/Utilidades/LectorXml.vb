@@ -55,7 +55,7 @@ Public Class LectorXml
                 Return "False"
             End If
 
-            lsRetorno = CStr(lista.Item(indice).InnerXml)
+            lsRetorno = lista.Item(indice).InnerXml
 
         Catch ex As Exception
             Return "False"

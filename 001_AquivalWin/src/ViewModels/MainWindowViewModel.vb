@@ -197,14 +197,14 @@ Public Class MainWindowViewModel
         ' string would not give one.
         If Acuifero.RutaGuardar.Equals(String.Empty) Then Return
         ' Con los nombres de los archivos de geometría y propiedades hidráulicas
-        Dim archprimero As String = Path.Combine(Path.GetDirectoryName(Acuifero.RutaGuardar), NomArchDatos)
-        Dim archsegundo As String = Path.Combine(Path.GetDirectoryName(Acuifero.RutaGuardar), NomArchParam)
+        Dim rutaDatos As String = Path.Combine(Path.GetDirectoryName(Acuifero.RutaGuardar), NomArchDatos)
+        Dim rutaParam As String = Path.Combine(Path.GetDirectoryName(Acuifero.RutaGuardar), NomArchParam)
 
-        If File.Exists(archprimero) AndAlso File.Exists(archsegundo) Then
-            Dim texto1 As String = File.ReadAllText(archprimero)
+        If File.Exists(rutaDatos) AndAlso File.Exists(rutaParam) Then
+            Dim textoDatos As String = File.ReadAllText(rutaDatos)
             ' The parameter file's text goes first, then a newline, then the data text. The data
             ' file is overwritten in place, and the parameter file is left as it is.
-            File.WriteAllText(archprimero, File.ReadAllText(archsegundo) + vbNewLine + texto1)
+            File.WriteAllText(rutaDatos, File.ReadAllText(rutaParam) + vbNewLine + textoDatos)
         End If
     End Sub
 

@@ -162,14 +162,13 @@ Public Class MainWindowViewModel
         ' asking.
         If Acuifero.CaracterizacionIsEnabled Then
 
-            ' The cast works because Yes, No and Cancel have the same numeric values in the
-            ' Windows Forms and WPF result enums. No falls through and allows closing.
-            Dim response As System.Windows.MessageBoxResult = CType(MessageBox.Show(My.Resources.Resources.msg_GuardarCambios, My.Resources.Resources.Label_Aquival, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question), System.Windows.MessageBoxResult)
-            If response = System.Windows.MessageBoxResult.Yes Then
+            ' No falls through and allows closing.
+            Dim response As DialogResult = MessageBox.Show(My.Resources.Resources.msg_GuardarCambios, My.Resources.Resources.Label_Aquival, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
+            If response = DialogResult.Yes Then
                 GuardarProject(Nothing)
                 ' A cancelled save dialog leaves the model without a path, and it stays open.
                 Return Not Acuifero.RutaGuardar.Equals(String.Empty)
-            ElseIf response = System.Windows.MessageBoxResult.Cancel Then
+            ElseIf response = DialogResult.Cancel Then
                 Return False
             End If
         End If

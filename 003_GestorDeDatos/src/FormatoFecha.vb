@@ -15,56 +15,56 @@ Public Class FormatoFecha
   Private Sub BT_accept_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BT_accept.Click
 
     ' Index n from 1 to 8 stores -n; observados picks the observed rather than the main code.
-    Select Case CStr(ComboBox1.SelectedIndex)
-      Case CStr(0)
+    Select Case ComboBox1.SelectedIndex
+      Case 0
         If Not LectorDatos.observados Then
           LectorDatos.CodFecha = LectorDatos.CodFecha
         Else
           LectorDatos.CodFecha_Obs = LectorDatos.CodFecha_Obs
         End If
-      Case CStr(1)
+      Case 1
         If Not LectorDatos.observados Then
           LectorDatos.CodFecha = -1
         Else
           LectorDatos.CodFecha_Obs = -1
         End If
-      Case CStr(2)
+      Case 2
         If Not LectorDatos.observados Then
           LectorDatos.CodFecha = -2
         Else
           LectorDatos.CodFecha_Obs = -2
         End If
-      Case CStr(3)
+      Case 3
         If Not LectorDatos.observados Then
           LectorDatos.CodFecha = -3
         Else
           LectorDatos.CodFecha_Obs = -3
         End If
-      Case CStr(4)
+      Case 4
         If Not LectorDatos.observados Then
           LectorDatos.CodFecha = -4
         Else
           LectorDatos.CodFecha_Obs = -4
         End If
-      Case CStr(5)
+      Case 5
         If Not LectorDatos.observados Then
           LectorDatos.CodFecha = -5
         Else
           LectorDatos.CodFecha_Obs = -5
         End If
-      Case CStr(6)
+      Case 6
         If Not LectorDatos.observados Then
           LectorDatos.CodFecha = -6
         Else
           LectorDatos.CodFecha_Obs = -6
         End If
-      Case CStr(7)
+      Case 7
         If Not LectorDatos.observados Then
           LectorDatos.CodFecha = -7
         Else
           LectorDatos.CodFecha_Obs = -7
         End If
-      Case CStr(8)
+      Case 8
         If Not LectorDatos.observados Then
           LectorDatos.CodFecha = -8
         Else

@@ -551,7 +551,7 @@ Public Class ControlDatosLib
 				End Select
 			End If
 
-111:		For i As Integer = 1 To NumColsEtiq
+			For i As Integer = 1 To NumColsEtiq
 				Dim coltmp As New DataColumn("Cod_" & i, Type.GetType("System.Int32"))
 				If Not observed Then
 					DT_Datos_Codigos.Columns.Add(coltmp)
@@ -653,11 +653,10 @@ Public Class ControlDatosLib
 						End If
 					End If
 				End If
-214:			MsgBox(My.Resources.FaltaInfoFecha, MsgBoxStyle.Critical, My.Resources.msgAtencion)
+				MsgBox(My.Resources.FaltaInfoFecha, MsgBoxStyle.Critical, My.Resources.msgAtencion)
 				LectCorrecta = False
 				Exit Sub
 salir:
-215:
 			End If
 			If CodFecha = -14 Then
 				Dim i1 As Integer = Aniini
@@ -715,7 +714,7 @@ salir:
 				Next
 			End If
 
-423:		LecturaValores(observed)
+			LecturaValores(observed)
 			If observed Then
 				If CodFecha_Obs = -11 Then
 					CambiaEtiuetas(DT_Datos_Series_Obs, DT_Datos_CodigosObserv, etiqDesplegables_Obs)
@@ -1038,7 +1037,7 @@ salir:
 						End If
 						contador = contador + 1
 					End While
-21:					If contador <> todoslosvalores.Length Then
+					If contador <> todoslosvalores.Length Then
 						MsgBox(My.Resources.NoCoincidenciaFechasSeries, MsgBoxStyle.Critical, My.Resources.msgAtencion)
 						LectCorrecta = False
 						Exit Sub

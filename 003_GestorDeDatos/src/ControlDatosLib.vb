@@ -781,7 +781,7 @@ salir:
 			For i As Integer = 0 To todoslosvalores.Length - 1
 				Dim cadenaAcortar As String = todoslosvalores(i)
 				cadenaAcortar = cadenaAcortar.TrimEnd(CType(vbTab, Char))
-				cadenaAcortar = cadenaAcortar.TrimEnd(CType(" "c, Char))
+				cadenaAcortar = cadenaAcortar.TrimEnd(" "c)
 				todoslosvalores(i) = cadenaAcortar
 			Next
 
@@ -1061,7 +1061,7 @@ salir:
 							vectorAbcisas(i) = vectorAbcisas(i) & Valoresvector(k, i) & "-"
 						Next
 						'quite el ultimo carácter "-" para formar la abcisa
-						vectorAbcisas(i) = vectorAbcisas(i).TrimEnd(CType("-"c, Char))
+						vectorAbcisas(i) = vectorAbcisas(i).TrimEnd("-"c)
 					Next
 					If Not IsDate(vectorAbcisas(0)) Then
 						TipoSerie = TipoSeries.SerieString

@@ -746,15 +746,13 @@ salir:
 		Dim todoslosvalores(), valores() As String
 		Dim datosstr As String = ""
 		Dim Valoresvector(,) As String
-		Dim numerocolumnas As Integer
 		If Not SerieTabla Then
 			Try
 				datosstr = LectorComand.DameValor("SERIES")
 				' Strips the two characters on each side, the line breaks around the tag content.
 				' Content shorter than that throws and is reported as a SERIES error.
 				datosstr = datosstr.Remove(0, 2)
-				numerocolumnas = datosstr.Length
-				datosstr = datosstr.Remove(numerocolumnas - 2, 2)
+				datosstr = datosstr.Remove(datosstr.Length - 2, 2)
 			Catch ex As Exception
 				MsgBox(String.Format(My.Resources.ErrorEnLecturaEtiqueta, "SERIES"), MsgBoxStyle.Critical, My.Resources.msgAtencion)
 				LectCorrecta = False

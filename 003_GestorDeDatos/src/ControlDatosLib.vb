@@ -659,28 +659,28 @@ Public Class ControlDatosLib
 salir:
 			End If
 			If CodFecha = -14 Then
-				Dim i1 As Integer = Aniini
-				Dim i2 As Integer = mesini
+				Dim anyoActual As Integer = Aniini
+				Dim mesActual As Integer = mesini
 				' Lists every month from start to end inclusive as m/yyyy. Example: 11/2000 to
 				' 2/2001 gives 11/2000, 12/2000, 1/2001, 2/2001.
 				ReDim vectMeses(0)
-				vectMeses(0) = i2 & "/" & i1
-				i2 = i2 + 1
-				If i2 > 12 Then
-					i2 = 1
-					i1 = i1 + 1
+				vectMeses(0) = mesActual & "/" & anyoActual
+				mesActual = mesActual + 1
+				If mesActual > 12 Then
+					mesActual = 1
+					anyoActual = anyoActual + 1
 				End If
 
-				While i1 <= anifin
-					If i1 = anifin Then
-						If i2 > mesfin Then Exit While
+				While anyoActual <= anifin
+					If anyoActual = anifin Then
+						If mesActual > mesfin Then Exit While
 					End If
 					ReDim Preserve vectMeses(vectMeses.Length)
-					vectMeses(vectMeses.Length - 1) = i2 & "/" & i1
-					i2 = i2 + 1
-					If i2 > 12 Then
-						i2 = 1
-						i1 = i1 + 1
+					vectMeses(vectMeses.Length - 1) = mesActual & "/" & anyoActual
+					mesActual = mesActual + 1
+					If mesActual > 12 Then
+						mesActual = 1
+						anyoActual = anyoActual + 1
 					End If
 				End While
 

@@ -853,14 +853,14 @@ salir:
 		Try
 
 
-			Dim i1 As Integer = 0
+			Dim codf As Integer = 0
 			If Not observad Then
-				i1 = CodFecha
+				codf = CodFecha
 			Else
-				i1 = CodFecha_Obs
+				codf = CodFecha_Obs
 			End If
 
-			Select Case i1
+			Select Case codf
 				Case 0 'SerieOrdenada
 					Dim vectorAbcisas(todoslosvalores.Length - 1) As Double
 					For i As Integer = 0 To vectorAbcisas.Length - 1

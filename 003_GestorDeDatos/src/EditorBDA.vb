@@ -247,7 +247,7 @@ Public Class EditorBDA
                             ByVal S_Codigo As String, ByVal S_sqlEscribe1 As String, _
                             ByVal S_Campos() As String) As Boolean
         Dim S_SQL As String = ""
-        Dim S_numFilInsert As String = CStr(0)
+        Dim S_numFilInsert As String = "0"
         Dim maxCod As Integer
         Dim dr As DataRow
         Dim i, t As Integer

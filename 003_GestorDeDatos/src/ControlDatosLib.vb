@@ -1966,16 +1966,16 @@ salir:
 		' up.
 		Using fileExportarCal As New StreamWriter(rutaEscenario & "\calidad_GD.csv", False, System.Text.Encoding.Default)
 
-			Dim search As String
-			search = "Contaminante" & originalListSeparator & "Fecha" & originalListSeparator & "Elemento" & originalListSeparator & "Valor" & originalListSeparator & "Tipo"
-			fileExportarCal.WriteLine(search)
+			Dim linea As String
+			linea = "Contaminante" & originalListSeparator & "Fecha" & originalListSeparator & "Elemento" & originalListSeparator & "Valor" & originalListSeparator & "Tipo"
+			fileExportarCal.WriteLine(linea)
 
 			For Each r As DataRow In ds.Tables("Calidad").Rows
-				search = ""
+				linea = ""
 				For k As Integer = 0 To ds.Tables("Calidad").Columns.Count - 1
-					search = search & r(k) & originalListSeparator
+					linea = linea & r(k) & originalListSeparator
 				Next
-				fileExportarCal.WriteLine(search)
+				fileExportarCal.WriteLine(linea)
 			Next
 		End Using
 

@@ -1496,7 +1496,7 @@ salir:
 						Dim leyX(,) As String = DameLeySeparX(i)
 
 						' Caso especial. Hay que convertirlo en demanda
-						If tablaCodigos.Rows(i)(0) = 40 Then
+						If tablaCodigos.Rows(i)(0) = CodigoRes.Toma Then
 							' Code 40 is written with the element in code column 2 and data type
 							' 302, so these series are stored as demand series.
 							For j As Integer = 0 To datos.Length - 1
@@ -1562,7 +1562,7 @@ salir:
 		End Try
 
 		' EXPORTACIÓN DE GARANTÍAS. Lo hago aquí por aprovechar el archivo del Datatable codigos
-		If Not fromEvalHid AndAlso listCodigos.Contains(30) Then
+		If Not fromEvalHid AndAlso listCodigos.Contains(CodigoRes.Demanda) Then
 
 			mAvisos.MensajeLabel = My.Resources.preparandoGarantías
 
@@ -1574,7 +1574,7 @@ salir:
 
 				For i As Integer = 0 To tablaCodigos.Rows.Count - 1
 
-					If tablaCodigos.Rows(i)(0) = 30 And tablaCodigos.Rows(i)(2) = 304 Then
+					If tablaCodigos.Rows(i)(0) = CodigoRes.Demanda And tablaCodigos.Rows(i)(2) = 304 Then
 						Dim infoGarantias As DataTable = DameGarantias
 
 						If infoGarantias.Columns.Count = 0 Then

@@ -551,7 +551,7 @@ Public Class ControlDatosLib
 				End Select
 			End If
 
-111:		For i As Integer = 1 To NumColsEtiq
+			For i As Integer = 1 To NumColsEtiq
 				Dim coltmp As New DataColumn("Cod_" & i, Type.GetType("System.Int32"))
 				If Not observed Then
 					DT_Datos_Codigos.Columns.Add(coltmp)
@@ -653,35 +653,34 @@ Public Class ControlDatosLib
 						End If
 					End If
 				End If
-214:			MsgBox(My.Resources.FaltaInfoFecha, MsgBoxStyle.Critical, My.Resources.msgAtencion)
+				MsgBox(My.Resources.FaltaInfoFecha, MsgBoxStyle.Critical, My.Resources.msgAtencion)
 				LectCorrecta = False
 				Exit Sub
 salir:
-215:
 			End If
 			If CodFecha = -14 Then
-				Dim i1 As Integer = Aniini
-				Dim i2 As Integer = mesini
+				Dim anyoActual As Integer = Aniini
+				Dim mesActual As Integer = mesini
 				' Lists every month from start to end inclusive as m/yyyy. Example: 11/2000 to
 				' 2/2001 gives 11/2000, 12/2000, 1/2001, 2/2001.
 				ReDim vectMeses(0)
-				vectMeses(0) = i2 & "/" & i1
-				i2 = i2 + 1
-				If i2 > 12 Then
-					i2 = 1
-					i1 = i1 + 1
+				vectMeses(0) = mesActual & "/" & anyoActual
+				mesActual = mesActual + 1
+				If mesActual > 12 Then
+					mesActual = 1
+					anyoActual = anyoActual + 1
 				End If
 
-				While i1 <= anifin
-					If i1 = anifin Then
-						If i2 > mesfin Then Exit While
+				While anyoActual <= anifin
+					If anyoActual = anifin Then
+						If mesActual > mesfin Then Exit While
 					End If
 					ReDim Preserve vectMeses(vectMeses.Length)
-					vectMeses(vectMeses.Length - 1) = i2 & "/" & i1
-					i2 = i2 + 1
-					If i2 > 12 Then
-						i2 = 1
-						i1 = i1 + 1
+					vectMeses(vectMeses.Length - 1) = mesActual & "/" & anyoActual
+					mesActual = mesActual + 1
+					If mesActual > 12 Then
+						mesActual = 1
+						anyoActual = anyoActual + 1
 					End If
 				End While
 
@@ -715,7 +714,7 @@ salir:
 				Next
 			End If
 
-423:		LecturaValores(observed)
+			LecturaValores(observed)
 			If observed Then
 				If CodFecha_Obs = -11 Then
 					CambiaEtiuetas(DT_Datos_Series_Obs, DT_Datos_CodigosObserv, etiqDesplegables_Obs)
@@ -747,15 +746,13 @@ salir:
 		Dim todoslosvalores(), valores() As String
 		Dim datosstr As String = ""
 		Dim Valoresvector(,) As String
-		Dim numerocolumnas As Integer
 		If Not SerieTabla Then
 			Try
 				datosstr = LectorComand.DameValor("SERIES")
 				' Strips the two characters on each side, the line breaks around the tag content.
 				' Content shorter than that throws and is reported as a SERIES error.
 				datosstr = datosstr.Remove(0, 2)
-				numerocolumnas = datosstr.Length
-				datosstr = datosstr.Remove(numerocolumnas - 2, 2)
+				datosstr = datosstr.Remove(datosstr.Length - 2, 2)
 			Catch ex As Exception
 				MsgBox(String.Format(My.Resources.ErrorEnLecturaEtiqueta, "SERIES"), MsgBoxStyle.Critical, My.Resources.msgAtencion)
 				LectCorrecta = False
@@ -782,7 +779,7 @@ salir:
 			For i As Integer = 0 To todoslosvalores.Length - 1
 				Dim cadenaAcortar As String = todoslosvalores(i)
 				cadenaAcortar = cadenaAcortar.TrimEnd(CType(vbTab, Char))
-				cadenaAcortar = cadenaAcortar.TrimEnd(CType(" "c, Char))
+				cadenaAcortar = cadenaAcortar.TrimEnd(" "c)
 				todoslosvalores(i) = cadenaAcortar
 			Next
 
@@ -856,14 +853,14 @@ salir:
 		Try
 
 
-			Dim i1 As Integer = 0
+			Dim codf As Integer = 0
 			If Not observad Then
-				i1 = CodFecha
+				codf = CodFecha
 			Else
-				i1 = CodFecha_Obs
+				codf = CodFecha_Obs
 			End If
 
-			Select Case i1
+			Select Case codf
 				Case 0 'SerieOrdenada
 					Dim vectorAbcisas(todoslosvalores.Length - 1) As Double
 					For i As Integer = 0 To vectorAbcisas.Length - 1
@@ -1038,7 +1035,7 @@ salir:
 						End If
 						contador = contador + 1
 					End While
-21:					If contador <> todoslosvalores.Length Then
+					If contador <> todoslosvalores.Length Then
 						MsgBox(My.Resources.NoCoincidenciaFechasSeries, MsgBoxStyle.Critical, My.Resources.msgAtencion)
 						LectCorrecta = False
 						Exit Sub
@@ -1062,7 +1059,7 @@ salir:
 							vectorAbcisas(i) = vectorAbcisas(i) & Valoresvector(k, i) & "-"
 						Next
 						'quite el ultimo carácter "-" para formar la abcisa
-						vectorAbcisas(i) = vectorAbcisas(i).TrimEnd(CType("-"c, Char))
+						vectorAbcisas(i) = vectorAbcisas(i).TrimEnd("-"c)
 					Next
 					If Not IsDate(vectorAbcisas(0)) Then
 						TipoSerie = TipoSeries.SerieString
@@ -1499,7 +1496,7 @@ salir:
 						Dim leyX(,) As String = DameLeySeparX(i)
 
 						' Caso especial. Hay que convertirlo en demanda
-						If tablaCodigos.Rows(i)(0) = 40 Then
+						If tablaCodigos.Rows(i)(0) = CodigoRes.Toma Then
 							' Code 40 is written with the element in code column 2 and data type
 							' 302, so these series are stored as demand series.
 							For j As Integer = 0 To datos.Length - 1
@@ -1565,7 +1562,7 @@ salir:
 		End Try
 
 		' EXPORTACIÓN DE GARANTÍAS. Lo hago aquí por aprovechar el archivo del Datatable codigos
-		If Not fromEvalHid AndAlso listCodigos.Contains(30) Then
+		If Not fromEvalHid AndAlso listCodigos.Contains(CodigoRes.Demanda) Then
 
 			mAvisos.MensajeLabel = My.Resources.preparandoGarantías
 
@@ -1577,7 +1574,7 @@ salir:
 
 				For i As Integer = 0 To tablaCodigos.Rows.Count - 1
 
-					If tablaCodigos.Rows(i)(0) = 30 And tablaCodigos.Rows(i)(2) = 304 Then
+					If tablaCodigos.Rows(i)(0) = CodigoRes.Demanda And tablaCodigos.Rows(i)(2) = 304 Then
 						Dim infoGarantias As DataTable = DameGarantias
 
 						If infoGarantias.Columns.Count = 0 Then
@@ -1969,16 +1966,16 @@ salir:
 		' up.
 		Using fileExportarCal As New StreamWriter(rutaEscenario & "\calidad_GD.csv", False, System.Text.Encoding.Default)
 
-			Dim search As String
-			search = "Contaminante" & originalListSeparator & "Fecha" & originalListSeparator & "Elemento" & originalListSeparator & "Valor" & originalListSeparator & "Tipo"
-			fileExportarCal.WriteLine(search)
+			Dim linea As String
+			linea = "Contaminante" & originalListSeparator & "Fecha" & originalListSeparator & "Elemento" & originalListSeparator & "Valor" & originalListSeparator & "Tipo"
+			fileExportarCal.WriteLine(linea)
 
 			For Each r As DataRow In ds.Tables("Calidad").Rows
-				search = ""
+				linea = ""
 				For k As Integer = 0 To ds.Tables("Calidad").Columns.Count - 1
-					search = search & r(k) & originalListSeparator
+					linea = linea & r(k) & originalListSeparator
 				Next
-				fileExportarCal.WriteLine(search)
+				fileExportarCal.WriteLine(linea)
 			Next
 		End Using
 

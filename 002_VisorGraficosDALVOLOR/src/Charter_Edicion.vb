@@ -304,13 +304,13 @@ Public Class Charter_Edicion
             Case 1
                 tipografico = DataVisualization.Charting.SeriesChartType.Line
             Case 2
-                tipografico = 4
+                tipografico = DataVisualization.Charting.SeriesChartType.Spline
             Case 3
-                tipografico = 7
+                tipografico = DataVisualization.Charting.SeriesChartType.Bar
             Case 4
-                tipografico = 10
+                tipografico = DataVisualization.Charting.SeriesChartType.Column
             Case 5
-                tipografico = 12
+                tipografico = DataVisualization.Charting.SeriesChartType.StackedColumn100
 
         End Select
         Return (tipografico)
@@ -323,15 +323,15 @@ Public Class Charter_Edicion
         Dim tipolinea As Integer
         Select Case indice
             Case 0
-                tipolinea = 5
+                tipolinea = DataVisualization.Charting.ChartDashStyle.Solid
             Case 1
-                tipolinea = 1
+                tipolinea = DataVisualization.Charting.ChartDashStyle.Dash
             Case 2
-                tipolinea = 2
+                tipolinea = DataVisualization.Charting.ChartDashStyle.DashDot
             Case 3
-                tipolinea = 3
+                tipolinea = DataVisualization.Charting.ChartDashStyle.DashDotDot
             Case 4
-                tipolinea = 4
+                tipolinea = DataVisualization.Charting.ChartDashStyle.Dot
 
         End Select
         Return (tipolinea)
@@ -344,23 +344,23 @@ Public Class Charter_Edicion
         Dim tipopunto As Integer
         Select Case indice
             Case 0
-                tipopunto = 2
+                tipopunto = DataVisualization.Charting.MarkerStyle.Circle
             Case 1
-                tipopunto = 5
+                tipopunto = DataVisualization.Charting.MarkerStyle.Cross
             Case 2
-                tipopunto = 3
+                tipopunto = DataVisualization.Charting.MarkerStyle.Diamond
             Case 3
-                tipopunto = 1
+                tipopunto = DataVisualization.Charting.MarkerStyle.Square
             Case 4
-                tipopunto = 9
+                tipopunto = DataVisualization.Charting.MarkerStyle.Star10
             Case 5
-                tipopunto = 6
+                tipopunto = DataVisualization.Charting.MarkerStyle.Star4
             Case 6
-                tipopunto = 7
+                tipopunto = DataVisualization.Charting.MarkerStyle.Star5
             Case 7
-                tipopunto = 8
+                tipopunto = DataVisualization.Charting.MarkerStyle.Star6
             Case 8
-                tipopunto = 4
+                tipopunto = DataVisualization.Charting.MarkerStyle.Triangle
 
         End Select
         Return (tipopunto)

@@ -65,13 +65,13 @@ Public Class Charter_Edicion
             For i = 0 To GrafPrincipal.Chart1.Series.Count - 1
                 Introcolores(i) = GrafPrincipal.Chart1.Series(i).Color
             Next
-            Dim tipoeje As Integer
+            Dim tipografico As Integer
             Dim tipolinea As Integer
             If CB_TipoCurva.Visible = True Then
-                tipoeje = CambiaTipoGraf(CB_TipoCurva.SelectedIndex)
+                tipografico = CambiaTipoGraf(CB_TipoCurva.SelectedIndex)
             Else
                 ' With the type combo hidden (Simrisk), the series keeps its current chart type.
-                tipoeje = GrafPrincipal.Chart1.Series(CB_Series.SelectedItem.ToString).ChartType
+                tipografico = GrafPrincipal.Chart1.Series(CB_Series.SelectedItem.ToString).ChartType
             End If
             ' -1 stays only for types other than Line or Point, and in that case 0 is passed
             ' instead.
@@ -83,9 +83,9 @@ Public Class Charter_Edicion
             End If
 
             If CB_TipoCurva.SelectedIndex = 1 Or CB_TipoCurva.SelectedIndex = 0 Then
-                GrafPrincipal.EditarSerie(TB_Nombre.Text, tipoeje, CB_Eje.SelectedIndex, collor, tipolinea, CB_Series.SelectedIndex)
+                GrafPrincipal.EditarSerie(TB_Nombre.Text, tipografico, CB_Eje.SelectedIndex, collor, tipolinea, CB_Series.SelectedIndex)
             Else
-                GrafPrincipal.EditarSerie(TB_Nombre.Text, tipoeje, CB_Eje.SelectedIndex, collor, 0, CB_Series.SelectedIndex)
+                GrafPrincipal.EditarSerie(TB_Nombre.Text, tipografico, CB_Eje.SelectedIndex, collor, 0, CB_Series.SelectedIndex)
             End If
 
             ' Every series except the edited one gets its snapshot colour back, so only the edited
@@ -201,8 +201,8 @@ Public Class Charter_Edicion
             Dim tipocurva = GrafPrincipal.Chart1.Series(TB_Nombre.Text).BorderDashStyle.ToString()
             SelectTipoCurva(tipocurva)
         ElseIf tipografico = "Point" Then
-            Dim tipolinea = GrafPrincipal.Chart1.Series(TB_Nombre.Text).MarkerStyle.ToString()
-            SelectTipoPunto(tipolinea)
+            Dim tipopunto = GrafPrincipal.Chart1.Series(TB_Nombre.Text).MarkerStyle.ToString()
+            SelectTipoPunto(tipopunto)
         End If
         Dim tipoeje = GrafPrincipal.Chart1.Series(TB_Nombre.Text).YAxisType.ToString
         SelectTipoEje(tipoeje)
@@ -415,7 +415,7 @@ Public Class Charter_Edicion
     ''' <summary>
     ''' Runs on click. If the dialog is cancelled, the panel is repainted with the previous collor.
     ''' </summary>
-    Private Sub Panel1_Paint(sender As System.Object, e As System.EventArgs) Handles Panel1.Click
+    Private Sub Panel1_Click(sender As System.Object, e As System.EventArgs) Handles Panel1.Click
         If ColorDialog1.ShowDialog = DialogResult.OK Then
             collor = ColorDialog1.Color
             coloreado = True

@@ -30,8 +30,7 @@ Public Class Charter_Grafico
         Triangulo
     End Enum
     ''' <summary>
-    ''' The values match the series kind reported by LectorDatos.TipoSerie. CrearNuevoGraf also
-    ''' assigns 2 and 3 directly.
+    ''' The values match the series kind reported by LectorDatos.TipoSerie.
     ''' </summary>
     Public Enum TipoSeries As Integer
 
@@ -430,13 +429,13 @@ Public Class Charter_Grafico
         Me.CambiaTipoGrafico(nomSerie, TipoGraf)
         ' TipoGraf is compared as a SeriesChartType value: 3 is Line and 0 is Point. TipoLinPunt
         ' is read as a dash style for Line and as a marker style for Point.
-        If TipoGraf = 3 Then
+        If TipoGraf = SeriesChartType.Line Then
             Me.CambiaTipoLinea(nomSerie, TipoLinPunt)
-        ElseIf TipoGraf = 0 Then
+        ElseIf TipoGraf = SeriesChartType.Point Then
             Me.CambiaTipoPunto(nomSerie, TipoLinPunt)
         End If
 
-        If TipoGraf <> 0 Then
+        If TipoGraf <> SeriesChartType.Point Then
             Chart1.Series(nomSerie).MarkerStyle = DataVisualization.Charting.MarkerStyle.None
 
         End If
@@ -708,37 +707,37 @@ Public Class Charter_Grafico
                                     ' annual (3) so AjustarDisenyo uses yearly intervals.
                                     RangoX(contax) = Convert.ToDateTime("1-1-" & rangog(1, contay))
                                     Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "yyyy"
-                                    TipoDeSerie = 3
+                                    TipoDeSerie = TipoSeries.SerieAnual
                                 End If
                             Case -11 ',//MES HIDROLOGICO
                                 If aTipoG = 1 Then
                                     RangoX(contax) = Convert.ToDateTime("1-1-" & rangog(1, contay))
                                     Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "yyyy"
-                                    TipoDeSerie = 3
+                                    TipoDeSerie = TipoSeries.SerieAnual
                                 End If
 
                             Case -15  ',//DIA opTipoGraf
                                 If aTipoG = 1 Then
                                     RangoX(contax) = Convert.ToDateTime("1-1-" & rangog(1, contay))
                                     Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "yyyy"
-                                    TipoDeSerie = 3
+                                    TipoDeSerie = TipoSeries.SerieAnual
                                 End If
                             Case -3
                                 Select Case aTipoG
                                     Case 1
                                         RangoX(contax) = Convert.ToDateTime(rangog(1, contay) & "-" & rangog(2, contay))
                                         Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "MMMM yyyy"
-                                        TipoDeSerie = 2
+                                        TipoDeSerie = TipoSeries.SerieMensual
                                     Case 2
                                         RangoX(contax) = Convert.ToDateTime("1-1-" & rangog(2, contay))
                                         Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "yyyy"
-                                        TipoDeSerie = 3
+                                        TipoDeSerie = TipoSeries.SerieAnual
                                 End Select
                             Case -2
                                 If aTipoG = 1 Then
                                     RangoX(contax) = Convert.ToDateTime("1-1-" & rangog(1, contay))
                                     Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "yyyy"
-                                    TipoDeSerie = 3
+                                    TipoDeSerie = TipoSeries.SerieAnual
                                 End If
                             Case Else ',//DIA DE SEMANA TipoGraf 
                                 RangoAX(contax) = rangog(aTipoG, contay)
@@ -2486,7 +2485,7 @@ Public Class Charter_Grafico
         Try
 
             copia.LimpiarGrafico()
-            copia.AjustarDisenyo(1)
+            copia.AjustarDisenyo(TipoSeries.SerieDiaria)
 
             For i = 0 To origen.Chart1.Series.Count - 1
 

@@ -296,7 +296,6 @@ Public Class Charter_Grafico
             Chart1.Series.Add(nameSer)
         Catch ex As Exception
             Do
-10:
                 Try
                     ' The counter suffix is appended to the name already tried, so repeated
                     ' clashes stack: "Q" is tried as "Q(1)" and then "Q(1)(2)". NameSerie is
@@ -962,7 +961,6 @@ Public Class Charter_Grafico
             'AUNQUE SU PUNTO INICIAL NO SEA 1 EN ENERO
             '=============================================
 
-25:
             ' This rotates the grouped points so the earliest date comes first while their cyclic
             ' order is kept. For X = [Oct, Nov, Dec, Jan, Feb], all in 2000, the earliest is at
             ' index 3 and the order becomes Jan, Feb, Oct, Nov, Dec.
@@ -975,7 +973,7 @@ Public Class Charter_Grafico
                 ' built.
                 RangoX.CopyTo(MedVal2, 0)
             Catch ex As Exception
-                GoTo 35
+                GoTo RellenarSerie
             End Try
 
             Dim vFecha As Date
@@ -1039,7 +1037,7 @@ Public Class Charter_Grafico
                 Next
             End If
 
-35:
+RellenarSerie:
             ' CodFech 0 gives every point the same text label. Positive codes plot the text keys
             ' in RangoAX. Negative codes plot the dates or labels in RangoX.
             Chart1.Series(i).Points.Clear()

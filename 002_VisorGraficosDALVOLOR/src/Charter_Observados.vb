@@ -373,13 +373,12 @@ Partial Public Class Charter_Observados
         End If
 
 
-215:    If GrafPrincipal.Chart1.Series.Count = 0 Then
+        If GrafPrincipal.Chart1.Series.Count = 0 Then
             ' Reached only when the chart holds no series. A chart that already shows series keeps
             ' them, and only the combos are set.
             anyadir()
             GrafPrincipal.CambiarMensaje = My.Resources.msgNoResultadoTipoGescal
         End If
-216:
     End Sub
 
     Private Sub CB_S8_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CB_S8.SelectedIndexChanged

@@ -1687,10 +1687,10 @@ RellenarSerie:
 
         If Zoomable = False Then Exit Sub
 
-        Dim val2 = Math.Sign(e.Delta)
+        Dim sentido = Math.Sign(e.Delta)
         Dim valY As Integer = Chart1.ChartAreas(0).AxisY.PixelPositionToValue(e.Y)
         Dim valX As Integer = Chart1.ChartAreas(0).AxisX.PixelPositionToValue(e.X)
-        If val2 > 0 Then
+        If sentido > 0 Then
             contaZoom += 0.05
             If contaZoom > 0.8 Then
 
@@ -1699,7 +1699,7 @@ RellenarSerie:
 
             End If
 
-        ElseIf val2 < 0 Then
+        ElseIf sentido < 0 Then
             contaZoom -= 0.05
             ' Scrolling back to depth 0 or below shows the full extent again.
             If contaZoom <= 0 Then
@@ -1948,12 +1948,12 @@ RellenarSerie:
 
     Private Sub GuardarPlantillaToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GuardarPlantillaToolStripMenuItem.Click
         Dim sRuta As String
-        Dim WoW As New SaveFileDialog
-        WoW.Title = My.Resources.NomGuardPlantilla
-        WoW.Filter = My.Resources.FilterProyect
-        If WoW.ShowDialog = Windows.Forms.DialogResult.OK Then
-            sRuta = WoW.FileName
-            WoW = Nothing
+        Dim sfd As New SaveFileDialog
+        sfd.Title = My.Resources.NomGuardPlantilla
+        sfd.Filter = My.Resources.FilterProyect
+        If sfd.ShowDialog = Windows.Forms.DialogResult.OK Then
+            sRuta = sfd.FileName
+            sfd = Nothing
 
             GuardaTemp(sRuta)
         End If

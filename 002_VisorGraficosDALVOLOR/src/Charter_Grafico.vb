@@ -384,7 +384,7 @@ Public Class Charter_Grafico
                 End If
             End If
         End If
-        Chart1.Series(nameSer).ToolTip = "#VALX" & "" & " - #VALY" & ""
+        Chart1.Series(nameSer).ToolTip = "#VALX - #VALY"
         Chart1.Series(nameSer).ChartArea = "ChartArea1"
         ' Range selection is switched on only when the first series arrives. LimpiarGrafico and
         ' BorrarSerie switch it off again when the chart is emptied.
@@ -1267,7 +1267,7 @@ RellenarSerie:
 
                 '--------------
                 Chart1.Series(ein).BorderWidth = 2
-                Chart1.Series(ein).ToolTip = "#VALX" & "" & " - #VALY" & ""
+                Chart1.Series(ein).ToolTip = "#VALX - #VALY"
                 linea = XML1.DameValor("TIPO_GRAF", ein)
                 Chart1.Series(ein).ChartType = Convert.ToInt32(linea)
                 If Chart1.Series(ein).ChartType = SeriesChartType.Line Then

@@ -631,7 +631,7 @@ Partial Public Class Charter_Observados
         End If
     End Sub
 
-    Private Sub BT_Addnyadir_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BT_Add.Click
+    Private Sub BT_Add_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BT_Add.Click
         anyadir()
     End Sub
 

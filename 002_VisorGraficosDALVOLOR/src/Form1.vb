@@ -8,9 +8,9 @@ Public Class Form1
     ''' </summary>
     Public Nocargar As Boolean = True 'bandera de carga correcta de archivos
     ''' <summary>
-    ''' Despite its name, True means the last read through LectorDatos.LecturaCorrecta succeeded.
+    ''' True when the last read through LectorDatos.LecturaCorrecta succeeded.
     ''' </summary>
-    Public ArchIncorr As Boolean = False  'Bandera que controla la correcta lectura de archivos de resultados
+    Public ArchCorrecto As Boolean = False  'Bandera que controla la correcta lectura de archivos de resultados
     Friend LectorDatos As New ControlDatosLib() 'objeto lector de datos
     Public Arch1 As String = ""  'nombre del archivo de resultados
     Public Arch2 As String = ""  'nombre del archivo de datos observados
@@ -239,10 +239,10 @@ Public Class Form1
                 ' Index 0 is the results file and index 1 the observed file. LecturaCorrecta
                 ' reflects the last of these reads.
                 LectorDatos.RutaArchivResult(0) = Arch1
-                ArchIncorr = LectorDatos.LecturaCorrecta
+                ArchCorrecto = LectorDatos.LecturaCorrecta
 
                 ' A results file that cannot be read closes the form.
-                If (ArchIncorr = False) Then 'Si el archivo no se lee bien
+                If (ArchCorrecto = False) Then 'Si el archivo no se lee bien
                     Me.Close()
                     Exit Sub
                 End If
@@ -250,9 +250,9 @@ Public Class Form1
                 PonerTituloVentana()
                 If (Arch2 <> "") And (Arch2 <> "False") Then
                     LectorDatos.RutaArchivResult(1) = Arch2
-                    ArchIncorr = LectorDatos.LecturaCorrecta
+                    ArchCorrecto = LectorDatos.LecturaCorrecta
                     'Si el archivo no se lee bien, chulo, seguimos solo leyendo el de resultados
-                    If (ArchIncorr = False) Then
+                    If (ArchCorrecto = False) Then
                         MsgBox(My.Resources.ObserIncorr, MsgBoxStyle.Information, My.Resources.Atencion)
                     Else
                         Charter_Grafico1.Arch2 = Arch2
@@ -413,8 +413,8 @@ Public Class Form1
             Charter_Grafico1.LimpiarGrafico()
             DesactivarModulos()
             LectorDatos.RutaArchivResult(0) = Arch1
-            ArchIncorr = LectorDatos.LecturaCorrecta
-            If ArchIncorr = True Then
+            ArchCorrecto = LectorDatos.LecturaCorrecta
+            If ArchCorrecto = True Then
                 PonerTituloVentana()
                 CargaSimrisk()
                 ActivarModulos()  'Se activa lectura y escritura de datos
@@ -457,8 +457,8 @@ Public Class Form1
     End Sub
     Private Sub GuardarToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GuardarToolStripMenuItem.Click
         ' Saving is refused unless the last read through LectorDatos succeeded.
-        ArchIncorr = LectorDatos.LecturaCorrecta
-        If ArchIncorr Then
+        ArchCorrecto = LectorDatos.LecturaCorrecta
+        If ArchCorrecto Then
             Dim nombre As New SaveFileDialog
             nombre.Title = My.Resources.NomGuardPlantilla
             nombre.Filter = My.Resources.FilterProyect

@@ -629,10 +629,10 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Despite the name, this runs on every tab change. The status strip is only visible on
+    ''' Runs on every tab change. The status strip is only visible on
     ''' TP_Resum. With no pages, SelectedTab is Nothing, and the resulting exception is swallowed.
     ''' </summary>
-    Private Sub TP_Resum_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TB_Menus.SelectedIndexChanged
+    Private Sub TB_Menus_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TB_Menus.SelectedIndexChanged
         Try
             If TB_Menus.SelectedTab.Name = "TP_Resum" Then
                 StatusStrip1.Visible = True

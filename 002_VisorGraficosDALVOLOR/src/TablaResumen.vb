@@ -235,7 +235,7 @@ Public Class TablaResumen
     End Sub
 
 
-    Public Sub dataGridView1_CellFormatting(ByVal sender As Object, ByVal e As DataGridViewCellFormattingEventArgs) Handles DG_Garantias.CellFormatting
+    Public Sub DG_Garantias_CellFormatting(ByVal sender As Object, ByVal e As DataGridViewCellFormattingEventArgs) Handles DG_Garantias.CellFormatting
         If e.Value Is Nothing Then Exit Sub
         Dim cell As DataGridViewCell = DG_Garantias.Rows(e.RowIndex).Cells(e.ColumnIndex)
 
@@ -264,11 +264,11 @@ Public Class TablaResumen
     End Sub
 
     ''' <summary>
-    ''' Runs when the box loses focus, not on each keystroke. Text that is not a whole number
+    ''' Text that is not a whole number
     ''' becomes 0, negative values are raised to 0 and values above 15, the most Math.Round
     ''' takes, are lowered to 15.
     ''' </summary>
-    Private Sub TB_NumDecimales_TextChanged(sender As Object, e As EventArgs) Handles TB_NumDecimales.Leave
+    Private Sub TB_NumDecimales_Leave(sender As Object, e As EventArgs) Handles TB_NumDecimales.Leave
         Try
             TB_NumDecimales.Text = Convert.ToInt32(TB_NumDecimales.Text)
         Catch ex As Exception
@@ -284,7 +284,7 @@ Public Class TablaResumen
     Private Sub TB_NumDecimales_KeyUp(sender As Object, e As KeyEventArgs) Handles TB_NumDecimales.KeyUp
         If e.KeyCode = Keys.Enter Then
             ' Enter applies the value the same way as leaving the box.
-            TB_NumDecimales_TextChanged(New Object, New EventArgs)
+            TB_NumDecimales_Leave(New Object, New EventArgs)
         End If
     End Sub
 End Class

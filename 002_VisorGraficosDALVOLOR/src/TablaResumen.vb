@@ -72,8 +72,7 @@ Public Class TablaResumen
                 Dim suma As Double = 0
                 Dim sumaAnual(11) As Double
 
-                Dim Grafico_Muestra As New DataVisualization.Charting.Series
-                Grafico_Muestra = GrafPrincipal.Chart1.Series(CB_Series.SelectedIndex)
+                Dim Grafico_Muestra As DataVisualization.Charting.Series = GrafPrincipal.Chart1.Series(CB_Series.SelectedIndex)
                 For cont = 0 To Grafico_Muestra.Points.Count - 1
                     ' Points are grouped by count, twelve per row starting at the October column,
                     ' not by their dates. A trailing partial year fills only its first months and
@@ -191,7 +190,7 @@ Public Class TablaResumen
                     For cont2 As Integer = 0 To tablaGar.Rows.Count - 1
                         TablaGarGr.Rows.Add()
                         Dim valorreal As Double = tablaGar.Rows(cont2)(cont)
-                        TablaGarGr.Rows(cont2)(1) = Math.Round(CDbl(valorreal), mDecimales)
+                        TablaGarGr.Rows(cont2)(1) = Math.Round(valorreal, mDecimales)
                     Next
                     Exit For
                 End If

@@ -99,7 +99,7 @@ Public Class Charter_Analisis
        
         
         ' Lanzamos la Tabla de Resumen
-        Dim TT As New Form
+        Dim formulario As New Form
         Dim TablaRes As New TablaResumen
         TablaRes.AsignarGrafico = GrafPrincipal
         TablaRes.AsignarLectorDatos = LectorDatos
@@ -110,13 +110,13 @@ Public Class Charter_Analisis
             TablaRes.CodigoFecha = 0
         End If
 
-        TablaRes.Parent = TT
+        TablaRes.Parent = formulario
         TablaRes.Dock = DockStyle.Fill
-        TT.Width = 935
-        TT.Height = 535
-        TT.Icon = Me.ParentForm.Icon
-        TT.Text = My.Resources.tituloTablaValores
-        TT.Show()
+        formulario.Width = 935
+        formulario.Height = 535
+        formulario.Icon = Me.ParentForm.Icon
+        formulario.Text = My.Resources.tituloTablaValores
+        formulario.Show()
 
     End Sub
 

@@ -1080,7 +1080,7 @@ Public Class Charter_Add
                 End Try
                 idxSerie = GrafPrincipal.Chart1.Series.Count - 1
 
-                LectorDatos.TipoSerie = 5
+                LectorDatos.TipoSerie = ControlDatosLib.TipoSeries.SerieString
 
                 GrafPrincipal.Chart1.Series(idxSerie).XValueType = DataVisualization.Charting.ChartValueType.Auto
                 ' X values here are plain numbers, so any date label format is removed.

@@ -1151,7 +1151,7 @@ Public Class Charter_Add
         graphics.Dispose()
     End Sub
 
-Dim vtColores() As System.Drawing.Color
+    Dim vtColores() As System.Drawing.Color
     ''' <summary>
     ''' Builds numSri + 1 colours running red, yellow, green, cyan, blue. paso = 1020 / numSri
     ''' spreads the steps over four legs of 255. For numSri = 4, paso is 255 and the colours are

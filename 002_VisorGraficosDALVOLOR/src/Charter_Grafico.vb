@@ -1127,19 +1127,19 @@ RellenarSerie:
                     writer.WriteLine(linea)
                     linea = "<RESULTADO>" & Serie_Resultado(ein) & "</RESULTADO>"
                     writer.WriteLine(linea)
-                    linea = "<TIPO_GRAF>" & CInt((Chart1.Series(ein).ChartType)) & "</TIPO_GRAF>"
+                    linea = "<TIPO_GRAF>" & CInt(Chart1.Series(ein).ChartType) & "</TIPO_GRAF>"
                     writer.WriteLine(linea)
                     If Chart1.Series(ein).ChartType.ToString = "Line" Then
-                        linea = "<TIPO_LIN>" & CInt((Chart1.Series(ein).BorderDashStyle)) & "</TIPO_LIN>"
+                        linea = "<TIPO_LIN>" & CInt(Chart1.Series(ein).BorderDashStyle) & "</TIPO_LIN>"
                         writer.WriteLine(linea)
                     End If
                     If Chart1.Series(ein).ChartType.ToString = "Point" Then
-                        linea = "<TIPO_PUNTO>" & CInt((Chart1.Series(ein).MarkerStyle)) & "</TIPO_PUNTO>"
+                        linea = "<TIPO_PUNTO>" & CInt(Chart1.Series(ein).MarkerStyle) & "</TIPO_PUNTO>"
                         writer.WriteLine(linea)
                     End If
 
 
-                    linea = "<EJE>" & CInt((Chart1.Series(ein).YAxisType)) & "</EJE>"
+                    linea = "<EJE>" & CInt(Chart1.Series(ein).YAxisType) & "</EJE>"
                     writer.WriteLine(linea)
                     ' This makes palette colours explicit so ToArgb stores a real colour.
                     Chart1.ApplyPaletteColors()

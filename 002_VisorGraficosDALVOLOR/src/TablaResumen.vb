@@ -68,7 +68,7 @@ Public Class TablaResumen
 
                 Tabla.Columns.Add(My.Resources.dtTotal, Type.GetType("System.Double"))
                 DG_Tabla.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
-                Dim cont3 As Integer = 0
+                Dim mes As Integer = 0
                 Dim suma As Double = 0
                 Dim sumaAnual(11) As Double
 
@@ -77,7 +77,7 @@ Public Class TablaResumen
                     ' Points are grouped by count, twelve per row starting at the October column,
                     ' not by their dates. A trailing partial year fills only its first months and
                     ' gets no total cell.
-                    If cont3 = 0 Then
+                    If mes = 0 Then
                         Tabla.Rows.Add()
 
                         ' The year cell is rewritten for every month of the row, so the label ends
@@ -91,16 +91,16 @@ Public Class TablaResumen
                     ' Cells are rounded before being added to the row sum, while sumaAnual keeps
                     ' the unrounded values. So with 2 decimals, two months of 0.004 give a row
                     ' total of 0.00 but a column total of 0.01.
-                    Tabla.Rows(Tabla.Rows.Count - 1)(cont3 + 1) = Math.Round(Grafico_Muestra.Points(cont).YValues(0), mDecimales)
-                    suma += Tabla.Rows(Tabla.Rows.Count - 1)(cont3 + 1)
+                    Tabla.Rows(Tabla.Rows.Count - 1)(mes + 1) = Math.Round(Grafico_Muestra.Points(cont).YValues(0), mDecimales)
+                    suma += Tabla.Rows(Tabla.Rows.Count - 1)(mes + 1)
 
-                    sumaAnual(cont3) += Grafico_Muestra.Points(cont).YValues(0)
+                    sumaAnual(mes) += Grafico_Muestra.Points(cont).YValues(0)
 
-                    cont3 = cont3 + 1
-                    If cont3 = 12 Then
-                        ' cont3 is 12 here, so this writes column 13, the total column.
-                        Tabla.Rows(Tabla.Rows.Count - 1)(cont3 + 1) = Math.Round(suma, mDecimales)
-                        cont3 = 0
+                    mes = mes + 1
+                    If mes = 12 Then
+                        ' mes is 12 here, so this writes column 13, the total column.
+                        Tabla.Rows(Tabla.Rows.Count - 1)(mes + 1) = Math.Round(suma, mDecimales)
+                        mes = 0
                     End If
 
                 Next

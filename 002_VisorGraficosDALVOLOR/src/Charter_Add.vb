@@ -1080,7 +1080,7 @@ Public Class Charter_Add
                 End Try
                 idxSerie = GrafPrincipal.Chart1.Series.Count - 1
 
-                LectorDatos.TipoSerie = 5
+                LectorDatos.TipoSerie = ControlDatosLib.TipoSeries.SerieString
 
                 GrafPrincipal.Chart1.Series(idxSerie).XValueType = DataVisualization.Charting.ChartValueType.Auto
                 ' X values here are plain numbers, so any date label format is removed.
@@ -1151,7 +1151,7 @@ Public Class Charter_Add
         graphics.Dispose()
     End Sub
 
-Dim vtColores() As System.Drawing.Color
+    Dim vtColores() As System.Drawing.Color
     ''' <summary>
     ''' Builds numSri + 1 colours running red, yellow, green, cyan, blue. paso = 1020 / numSri
     ''' spreads the steps over four legs of 255. For numSri = 4, paso is 255 and the colours are

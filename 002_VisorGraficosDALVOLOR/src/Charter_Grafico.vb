@@ -30,8 +30,7 @@ Public Class Charter_Grafico
         Triangulo
     End Enum
     ''' <summary>
-    ''' The values match the series kind reported by LectorDatos.TipoSerie. CrearNuevoGraf also
-    ''' assigns 2 and 3 directly.
+    ''' The values match the series kind reported by LectorDatos.TipoSerie.
     ''' </summary>
     Public Enum TipoSeries As Integer
 
@@ -297,7 +296,6 @@ Public Class Charter_Grafico
             Chart1.Series.Add(nameSer)
         Catch ex As Exception
             Do
-10:
                 Try
                     ' The counter suffix is appended to the name already tried, so repeated
                     ' clashes stack: "Q" is tried as "Q(1)" and then "Q(1)(2)". NameSerie is
@@ -386,7 +384,7 @@ Public Class Charter_Grafico
                 End If
             End If
         End If
-        Chart1.Series(nameSer).ToolTip = "#VALX" & "" & " - #VALY" & ""
+        Chart1.Series(nameSer).ToolTip = "#VALX - #VALY"
         Chart1.Series(nameSer).ChartArea = "ChartArea1"
         ' Range selection is switched on only when the first series arrives. LimpiarGrafico and
         ' BorrarSerie switch it off again when the chart is emptied.
@@ -430,13 +428,13 @@ Public Class Charter_Grafico
         Me.CambiaTipoGrafico(nomSerie, TipoGraf)
         ' TipoGraf is compared as a SeriesChartType value: 3 is Line and 0 is Point. TipoLinPunt
         ' is read as a dash style for Line and as a marker style for Point.
-        If TipoGraf = 3 Then
+        If TipoGraf = SeriesChartType.Line Then
             Me.CambiaTipoLinea(nomSerie, TipoLinPunt)
-        ElseIf TipoGraf = 0 Then
+        ElseIf TipoGraf = SeriesChartType.Point Then
             Me.CambiaTipoPunto(nomSerie, TipoLinPunt)
         End If
 
-        If TipoGraf <> 0 Then
+        If TipoGraf <> SeriesChartType.Point Then
             Chart1.Series(nomSerie).MarkerStyle = DataVisualization.Charting.MarkerStyle.None
 
         End If
@@ -708,37 +706,37 @@ Public Class Charter_Grafico
                                     ' annual (3) so AjustarDisenyo uses yearly intervals.
                                     RangoX(contax) = Convert.ToDateTime("1-1-" & rangog(1, contay))
                                     Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "yyyy"
-                                    TipoDeSerie = 3
+                                    TipoDeSerie = TipoSeries.SerieAnual
                                 End If
                             Case -11 ',//MES HIDROLOGICO
                                 If aTipoG = 1 Then
                                     RangoX(contax) = Convert.ToDateTime("1-1-" & rangog(1, contay))
                                     Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "yyyy"
-                                    TipoDeSerie = 3
+                                    TipoDeSerie = TipoSeries.SerieAnual
                                 End If
 
                             Case -15  ',//DIA opTipoGraf
                                 If aTipoG = 1 Then
                                     RangoX(contax) = Convert.ToDateTime("1-1-" & rangog(1, contay))
                                     Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "yyyy"
-                                    TipoDeSerie = 3
+                                    TipoDeSerie = TipoSeries.SerieAnual
                                 End If
                             Case -3
                                 Select Case aTipoG
                                     Case 1
                                         RangoX(contax) = Convert.ToDateTime(rangog(1, contay) & "-" & rangog(2, contay))
                                         Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "MMMM yyyy"
-                                        TipoDeSerie = 2
+                                        TipoDeSerie = TipoSeries.SerieMensual
                                     Case 2
                                         RangoX(contax) = Convert.ToDateTime("1-1-" & rangog(2, contay))
                                         Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "yyyy"
-                                        TipoDeSerie = 3
+                                        TipoDeSerie = TipoSeries.SerieAnual
                                 End Select
                             Case -2
                                 If aTipoG = 1 Then
                                     RangoX(contax) = Convert.ToDateTime("1-1-" & rangog(1, contay))
                                     Chart1.ChartAreas(0).AxisX.LabelStyle.Format = "yyyy"
-                                    TipoDeSerie = 3
+                                    TipoDeSerie = TipoSeries.SerieAnual
                                 End If
                             Case Else ',//DIA DE SEMANA TipoGraf 
                                 RangoAX(contax) = rangog(aTipoG, contay)
@@ -963,7 +961,6 @@ Public Class Charter_Grafico
             'AUNQUE SU PUNTO INICIAL NO SEA 1 EN ENERO
             '=============================================
 
-25:
             ' This rotates the grouped points so the earliest date comes first while their cyclic
             ' order is kept. For X = [Oct, Nov, Dec, Jan, Feb], all in 2000, the earliest is at
             ' index 3 and the order becomes Jan, Feb, Oct, Nov, Dec.
@@ -976,7 +973,7 @@ Public Class Charter_Grafico
                 ' built.
                 RangoX.CopyTo(MedVal2, 0)
             Catch ex As Exception
-                GoTo 35
+                GoTo RellenarSerie
             End Try
 
             Dim vFecha As Date
@@ -1040,7 +1037,7 @@ Public Class Charter_Grafico
                 Next
             End If
 
-35:
+RellenarSerie:
             ' CodFech 0 gives every point the same text label. Positive codes plot the text keys
             ' in RangoAX. Negative codes plot the dates or labels in RangoX.
             Chart1.Series(i).Points.Clear()
@@ -1130,19 +1127,19 @@ Public Class Charter_Grafico
                     writer.WriteLine(linea)
                     linea = "<RESULTADO>" & Serie_Resultado(ein) & "</RESULTADO>"
                     writer.WriteLine(linea)
-                    linea = "<TIPO_GRAF>" & CInt((Chart1.Series(ein).ChartType)) & "</TIPO_GRAF>"
+                    linea = "<TIPO_GRAF>" & CInt(Chart1.Series(ein).ChartType) & "</TIPO_GRAF>"
                     writer.WriteLine(linea)
                     If Chart1.Series(ein).ChartType.ToString = "Line" Then
-                        linea = "<TIPO_LIN>" & CInt((Chart1.Series(ein).BorderDashStyle)) & "</TIPO_LIN>"
+                        linea = "<TIPO_LIN>" & CInt(Chart1.Series(ein).BorderDashStyle) & "</TIPO_LIN>"
                         writer.WriteLine(linea)
                     End If
                     If Chart1.Series(ein).ChartType.ToString = "Point" Then
-                        linea = "<TIPO_PUNTO>" & CInt((Chart1.Series(ein).MarkerStyle)) & "</TIPO_PUNTO>"
+                        linea = "<TIPO_PUNTO>" & CInt(Chart1.Series(ein).MarkerStyle) & "</TIPO_PUNTO>"
                         writer.WriteLine(linea)
                     End If
 
 
-                    linea = "<EJE>" & CInt((Chart1.Series(ein).YAxisType)) & "</EJE>"
+                    linea = "<EJE>" & CInt(Chart1.Series(ein).YAxisType) & "</EJE>"
                     writer.WriteLine(linea)
                     ' This makes palette colours explicit so ToArgb stores a real colour.
                     Chart1.ApplyPaletteColors()
@@ -1270,7 +1267,7 @@ Public Class Charter_Grafico
 
                 '--------------
                 Chart1.Series(ein).BorderWidth = 2
-                Chart1.Series(ein).ToolTip = "#VALX" & "" & " - #VALY" & ""
+                Chart1.Series(ein).ToolTip = "#VALX - #VALY"
                 linea = XML1.DameValor("TIPO_GRAF", ein)
                 Chart1.Series(ein).ChartType = Convert.ToInt32(linea)
                 If Chart1.Series(ein).ChartType = SeriesChartType.Line Then
@@ -1690,10 +1687,10 @@ Public Class Charter_Grafico
 
         If Zoomable = False Then Exit Sub
 
-        Dim val2 = Math.Sign(e.Delta)
+        Dim sentido = Math.Sign(e.Delta)
         Dim valY As Integer = Chart1.ChartAreas(0).AxisY.PixelPositionToValue(e.Y)
         Dim valX As Integer = Chart1.ChartAreas(0).AxisX.PixelPositionToValue(e.X)
-        If val2 > 0 Then
+        If sentido > 0 Then
             contaZoom += 0.05
             If contaZoom > 0.8 Then
 
@@ -1702,7 +1699,7 @@ Public Class Charter_Grafico
 
             End If
 
-        ElseIf val2 < 0 Then
+        ElseIf sentido < 0 Then
             contaZoom -= 0.05
             ' Scrolling back to depth 0 or below shows the full extent again.
             If contaZoom <= 0 Then
@@ -1951,12 +1948,12 @@ Public Class Charter_Grafico
 
     Private Sub GuardarPlantillaToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GuardarPlantillaToolStripMenuItem.Click
         Dim sRuta As String
-        Dim WoW As New SaveFileDialog
-        WoW.Title = My.Resources.NomGuardPlantilla
-        WoW.Filter = My.Resources.FilterProyect
-        If WoW.ShowDialog = Windows.Forms.DialogResult.OK Then
-            sRuta = WoW.FileName
-            WoW = Nothing
+        Dim sfd As New SaveFileDialog
+        sfd.Title = My.Resources.NomGuardPlantilla
+        sfd.Filter = My.Resources.FilterProyect
+        If sfd.ShowDialog = Windows.Forms.DialogResult.OK Then
+            sRuta = sfd.FileName
+            sfd = Nothing
 
             GuardaTemp(sRuta)
         End If
@@ -2486,7 +2483,7 @@ Public Class Charter_Grafico
         Try
 
             copia.LimpiarGrafico()
-            copia.AjustarDisenyo(1)
+            copia.AjustarDisenyo(TipoSeries.SerieDiaria)
 
             For i = 0 To origen.Chart1.Series.Count - 1
 

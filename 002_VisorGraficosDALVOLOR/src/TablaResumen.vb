@@ -68,17 +68,16 @@ Public Class TablaResumen
 
                 Tabla.Columns.Add(My.Resources.dtTotal, Type.GetType("System.Double"))
                 DG_Tabla.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
-                Dim cont3 As Integer = 0
+                Dim mes As Integer = 0
                 Dim suma As Double = 0
                 Dim sumaAnual(11) As Double
 
-                Dim Grafico_Muestra As New DataVisualization.Charting.Series
-                Grafico_Muestra = GrafPrincipal.Chart1.Series(CB_Series.SelectedIndex)
+                Dim Grafico_Muestra As DataVisualization.Charting.Series = GrafPrincipal.Chart1.Series(CB_Series.SelectedIndex)
                 For cont = 0 To Grafico_Muestra.Points.Count - 1
                     ' Points are grouped by count, twelve per row starting at the October column,
                     ' not by their dates. A trailing partial year fills only its first months and
                     ' gets no total cell.
-                    If cont3 = 0 Then
+                    If mes = 0 Then
                         Tabla.Rows.Add()
 
                         ' The year cell is rewritten for every month of the row, so the label ends
@@ -92,16 +91,16 @@ Public Class TablaResumen
                     ' Cells are rounded before being added to the row sum, while sumaAnual keeps
                     ' the unrounded values. So with 2 decimals, two months of 0.004 give a row
                     ' total of 0.00 but a column total of 0.01.
-                    Tabla.Rows(Tabla.Rows.Count - 1)(cont3 + 1) = Math.Round(Grafico_Muestra.Points(cont).YValues(0), mDecimales)
-                    suma += Tabla.Rows(Tabla.Rows.Count - 1)(cont3 + 1)
+                    Tabla.Rows(Tabla.Rows.Count - 1)(mes + 1) = Math.Round(Grafico_Muestra.Points(cont).YValues(0), mDecimales)
+                    suma += Tabla.Rows(Tabla.Rows.Count - 1)(mes + 1)
 
-                    sumaAnual(cont3) += Grafico_Muestra.Points(cont).YValues(0)
+                    sumaAnual(mes) += Grafico_Muestra.Points(cont).YValues(0)
 
-                    cont3 = cont3 + 1
-                    If cont3 = 12 Then
-                        ' cont3 is 12 here, so this writes column 13, the total column.
-                        Tabla.Rows(Tabla.Rows.Count - 1)(cont3 + 1) = Math.Round(suma, mDecimales)
-                        cont3 = 0
+                    mes = mes + 1
+                    If mes = 12 Then
+                        ' mes is 12 here, so this writes column 13, the total column.
+                        Tabla.Rows(Tabla.Rows.Count - 1)(mes + 1) = Math.Round(suma, mDecimales)
+                        mes = 0
                     End If
 
                 Next
@@ -191,7 +190,7 @@ Public Class TablaResumen
                     For cont2 As Integer = 0 To tablaGar.Rows.Count - 1
                         TablaGarGr.Rows.Add()
                         Dim valorreal As Double = tablaGar.Rows(cont2)(cont)
-                        TablaGarGr.Rows(cont2)(1) = Math.Round(CDbl(valorreal), mDecimales)
+                        TablaGarGr.Rows(cont2)(1) = Math.Round(valorreal, mDecimales)
                     Next
                     Exit For
                 End If
@@ -235,7 +234,7 @@ Public Class TablaResumen
     End Sub
 
 
-    Public Sub dataGridView1_CellFormatting(ByVal sender As Object, ByVal e As DataGridViewCellFormattingEventArgs) Handles DG_Garantias.CellFormatting
+    Public Sub DG_Garantias_CellFormatting(ByVal sender As Object, ByVal e As DataGridViewCellFormattingEventArgs) Handles DG_Garantias.CellFormatting
         If e.Value Is Nothing Then Exit Sub
         Dim cell As DataGridViewCell = DG_Garantias.Rows(e.RowIndex).Cells(e.ColumnIndex)
 
@@ -264,11 +263,11 @@ Public Class TablaResumen
     End Sub
 
     ''' <summary>
-    ''' Runs when the box loses focus, not on each keystroke. Text that is not a whole number
+    ''' Text that is not a whole number
     ''' becomes 0, negative values are raised to 0 and values above 15, the most Math.Round
     ''' takes, are lowered to 15.
     ''' </summary>
-    Private Sub TB_NumDecimales_TextChanged(sender As Object, e As EventArgs) Handles TB_NumDecimales.Leave
+    Private Sub TB_NumDecimales_Leave(sender As Object, e As EventArgs) Handles TB_NumDecimales.Leave
         Try
             TB_NumDecimales.Text = Convert.ToInt32(TB_NumDecimales.Text)
         Catch ex As Exception
@@ -284,7 +283,7 @@ Public Class TablaResumen
     Private Sub TB_NumDecimales_KeyUp(sender As Object, e As KeyEventArgs) Handles TB_NumDecimales.KeyUp
         If e.KeyCode = Keys.Enter Then
             ' Enter applies the value the same way as leaving the box.
-            TB_NumDecimales_TextChanged(New Object, New EventArgs)
+            TB_NumDecimales_Leave(New Object, New EventArgs)
         End If
     End Sub
 End Class

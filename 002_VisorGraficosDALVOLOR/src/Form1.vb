@@ -629,8 +629,8 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Runs on every tab change. The status strip is only visible on
-    ''' TP_Resum. With no pages, SelectedTab is Nothing, and the resulting exception is swallowed.
+    ''' The status strip is only visible on TP_Resum. With no pages, SelectedTab is Nothing, and
+    ''' the resulting exception is swallowed.
     ''' </summary>
     Private Sub TB_Menus_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TB_Menus.SelectedIndexChanged
         Try

@@ -263,9 +263,8 @@ Public Class TablaResumen
     End Sub
 
     ''' <summary>
-    ''' Text that is not a whole number
-    ''' becomes 0, negative values are raised to 0 and values above 15, the most Math.Round
-    ''' takes, are lowered to 15.
+    ''' Text that is not a whole number becomes 0, negative values are raised to 0 and values
+    ''' above 15, the most Math.Round takes, are lowered to 15.
     ''' </summary>
     Private Sub TB_NumDecimales_Leave(sender As Object, e As EventArgs) Handles TB_NumDecimales.Leave
         Try
